@@ -1,0 +1,348 @@
+Public Class MonthDayIndex
+    Inherits System.Windows.Forms.Panel
+
+    Public Event MonthDayClick(ByVal MonthDay As MonthDayIndex, ByVal t As eDayType)
+    Public Event TapAndHold(ByVal MonthDay As MonthDayIndex)
+
+    Enum eDayType
+        TYPE_TOP_LEFT
+        TYPE_TOP_RIGHT
+        TYPE_BOTTOM_LEFT
+        TYPE_BOTTOM_RIGHT
+    End Enum
+
+    Public Sub New()
+        cmTapAndHold = New ContextMenu()
+        eTimer = New Timer()
+    End Sub
+
+    Public WithEvents eTimer As Timer
+    Public WithEvents cmTapAndHold As ContextMenu
+    Public ptMousePostion As Point
+
+    Private mIndex As Integer
+    Property Index() As Integer
+        Get
+            Return mIndex
+        End Get
+        Set(ByVal Value As Integer)
+            mIndex = Value
+        End Set
+    End Property
+
+    Private mDayNr As Integer
+    Property DayNr() As Integer
+        Get
+            Return mDayNr
+        End Get
+        Set(ByVal Value As Integer)
+            mDayNr = Value
+        End Set
+    End Property
+
+    Private mVacance As Boolean = False
+    Property Vacance() As Boolean
+        Get
+            Return mVacance
+        End Get
+        Set(ByVal Value As Boolean)
+            mVacance = Value
+        End Set
+    End Property
+
+    Private mVacance2 As Boolean = False
+    Property Vacance2() As Boolean
+        Get
+            Return mVacance2
+        End Get
+        Set(ByVal Value As Boolean)
+            mVacance2 = Value
+        End Set
+    End Property
+
+    Private mVacance3 As Boolean = False
+    Property Vacance3() As Boolean
+        Get
+            Return mVacance3
+        End Get
+        Set(ByVal Value As Boolean)
+            mVacance3 = Value
+        End Set
+    End Property
+
+    Private mWeekDay As Integer
+    Property WeekDay() As Integer
+        Get
+            Return mWeekDay
+        End Get
+        Set(ByVal Value As Integer)
+            mWeekDay = Value
+        End Set
+    End Property
+
+    Private mTypeM As modAction.Action = modAction.Action.ACTION_NO_ACTION
+    Friend Property TypeM() As modAction.Action
+        Get
+            Return mTypeM
+        End Get
+        Set(ByVal Value As modAction.Action)
+            mTypeM = Value
+        End Set
+    End Property
+
+    Private mTypeA As modAction.Action = modAction.Action.ACTION_NO_ACTION
+    Friend Property TypeA() As modAction.Action
+        Get
+            Return mTypeA
+        End Get
+        Set(ByVal Value As modAction.Action)
+            mTypeA = Value
+        End Set
+    End Property
+
+    Private mReportM As Char = Chr(160)
+    Friend Property ReportM() As Char
+        Get
+            Return mReportM
+        End Get
+        Set(ByVal Value As Char)
+            mReportM = Value
+        End Set
+    End Property
+
+    Private mReportA As Char = Chr(160)
+    Friend Property ReportA() As Char
+        Get
+            Return mReportA
+        End Get
+        Set(ByVal Value As Char)
+            mReportA = Value
+        End Set
+    End Property
+
+    Private mFerie As Boolean = False
+    Friend Property Ferie() As Boolean
+        Get
+            Return mFerie
+        End Get
+        Set(ByVal Value As Boolean)
+            mFerie = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Shadows hides Control.Refresh, so this redraw runs only when called through a MonthDayIndex
+    ''' reference. It expects Controls(0) to be the day Label.
+    ''' </summary>
+    Shadows Sub Refresh()
+        Dim LabelDay As Label, bCurrentDay As Boolean = False, Item As Integer
+        LabelDay = CType(Me.Controls(0), Label)
+
+        Dim iDisplayType As String, iMainType As modAction.Action
+
+        ' A weekly rest in the morning forces the non-working default whatever bWorkingDays says.
+        If mTypeM = Action.ACTION_REPOS_HEBDOMADAIRE Then
+            iMainType = Action.ACTION_NON_TRAVAILLE
+        Else
+            If bWorkingDays(mWeekDay) Then
+                iMainType = Action.ACTION_TRAVAILLE
+            Else
+                iMainType = Action.ACTION_NON_TRAVAILLE
+            End If
+        End If
+
+        With LabelDay
+            If Not mDayNr = Today.Day Then
+            Else
+                ' Month and year are compared as one concatenated string, for example month 3
+                ' gives "3" followed by the year digits.
+                If Not dCurrent.Month & dCurrent.Year = Today.Month & Today.Year Then
+                Else
+                    bCurrentDay = True
+                End If
+            End If
+
+            ' Panel colour shows how many of the three zones are on holiday. In VB And binds
+            ' tighter than Or, so this means any two.
+            If Vacance And Vacance2 And Vacance3 Then
+                .Parent.BackColor = cColorB(Action.ACTION_CURRENT_SYSTEM_DAY)
+            ElseIf Vacance And Vacance2 Or Vacance And Vacance3 Or Vacance2 And Vacance3 Then
+                .Parent.BackColor = cColorB(Action.ACTION_TWO_SYSTEMS_DAY)
+            ElseIf Vacance Then
+                .Parent.BackColor = cColorB(Action.ACTION_SYSTEM_1_DAY)
+            ElseIf Vacance2 Then
+                .Parent.BackColor = cColorB(Action.ACTION_SYSTEM_2_DAY)
+            ElseIf Vacance3 Then
+                .Parent.BackColor = cColorB(Action.ACTION_SYSTEM_3_DAY)
+            Else
+                .Parent.BackColor = cColorB(Action.ACTION_NAVIGATION_DAY)
+            End If
+
+            ' A public holiday overrides every absence colour.
+            If Ferie Then
+                .BackColor = cColorB(Action.ACTION_SELRIVAN_GENERIC_DAY)
+                .ForeColor = cColorF(Action.ACTION_SELRIVAN_GENERIC_DAY)
+            Else
+                ' Same code in both halves gives that code, or the working-day default if empty.
+                ' One empty half gives the other half's code. Two different codes give the mixed
+                ' colour.
+                If mTypeM = mTypeA Then
+                    If mTypeM = Action.ACTION_NO_ACTION Then
+                        .BackColor = cColorB(iMainType)
+                        .ForeColor = cColorF(iMainType)
+                    Else
+                        .BackColor = cColorB(mTypeM)
+                        .ForeColor = cColorF(mTypeM)
+                    End If
+                Else
+                    If mTypeM = Action.ACTION_NO_ACTION Then
+                        .BackColor = cColorB(mTypeA)
+                        .ForeColor = cColorF(mTypeA)
+                    Else
+                        If mTypeA = Action.ACTION_NO_ACTION Then
+                            .BackColor = cColorB(mTypeM)
+                            .ForeColor = cColorF(mTypeM)
+                        Else
+                            .BackColor = cColorB(Action.ACTION_MIX_ACTION)
+                            .ForeColor = cColorF(Action.ACTION_MIX_ACTION)
+                        End If
+                    End If
+
+                End If
+            End If
+
+
+            ' Non-breaking spaces keep the padding from collapsing. For example, day 5 becomes "5"
+            ' plus one Chr(160).
+            iDisplayType = mDayNr.ToString.PadRight(2, Chr(160))
+
+            iDisplayType = iDisplayType & Chr(160) & _
+            IIf(mFerie, cAction1Letter(Action.ACTION_SELRIVAN_GENERIC_DAY), Chr(160)).ToString & Chr(13) & Chr(10)
+
+            ' Item 2 means the same code and no report: the two-letter code. Item 1 means the same
+            ' code and the same report: one letter plus the report. Item 0 means anything else:
+            ' lowercase morning letter, both reports, then lowercase afternoon letter.
+            If mTypeM = mTypeA Then
+                If mReportM = mReportA Then
+                    Item = IIf(mReportM = Chr(160), 2, 1)
+                Else
+                    Item = 0
+                End If
+            Else
+                Item = 0
+            End If
+
+            Select Case Item
+                Case 2
+                    .Text = iDisplayType & Chr(160) & sAction2Letters(mTypeM)
+                Case 1
+                    .Text = iDisplayType & Chr(160) & cAction1Letter(mTypeM) & mReportM
+                Case 0
+                    .Text = iDisplayType & cAction1Letter(mTypeM).ToString.ToLower & mReportM & mReportA & cAction1Letter(mTypeA).ToString.ToLower
+            End Select
+
+            .Text = .Text.PadRight(8, Chr(160))
+
+            ' Today's label is shrunk and offset by 2 pixels instead of 1, leaving a wider frame
+            ' of the panel colour.
+            If bCurrentDay Then
+                .Height = 28
+                .Width = 28
+                .Top = 2
+                .Left = 2
+                ' If the label matches the panel colour, the panel is inverted so the frame stays
+                ' visible.
+                If .BackColor.ToArgb = .Parent.BackColor.ToArgb Then .Parent.BackColor = Color.FromArgb(.Parent.BackColor.ToArgb Xor &HFFFFFF)
+            Else
+                .Height = 30
+                .Width = 30
+                .Top = 1
+                .Left = 1
+            End If
+
+
+        End With
+
+    End Sub
+
+    Private Function GetClickType() As eDayType
+
+        ' A point exactly on a midline counts as left or top.
+        If ptMousePostion.X <= Me.Width / 2 Then
+            GetClickType = eDayType.TYPE_BOTTOM_LEFT
+        Else
+            GetClickType = eDayType.TYPE_BOTTOM_RIGHT
+        End If
+
+        If ptMousePostion.Y <= Me.Height / 2 Then
+            If GetClickType = eDayType.TYPE_BOTTOM_LEFT Then
+                GetClickType = eDayType.TYPE_TOP_LEFT
+            Else
+                GetClickType = eDayType.TYPE_TOP_RIGHT
+            End If
+        End If
+
+        Dim t As Label
+        Dim cTemp1 As Color, cTemp2 As Color
+
+        t = CType(Me.Controls(0), Label)
+        cTemp1 = t.BackColor
+        cTemp2 = t.ForeColor
+
+        ' XOR with &HFFFFFF inverts the RGB and keeps alpha. The repeated Refresh keeps the
+        ' inverted label on screen briefly as tap feedback before the colours are restored.
+        t.BackColor = Color.FromArgb((&HFFFFFF Xor cTemp1.ToArgb))
+        t.ForeColor = Color.FromArgb((&HFFFFFF Xor cTemp2.ToArgb))
+
+        For iRetry As Integer = 0 To 10
+            t.Refresh()
+        Next
+
+        t.BackColor = cTemp1
+        t.ForeColor = cTemp2
+    End Function
+
+    Private Sub RaiseMonthDayClick(ByVal sender As Object, ByVal bDoubleClick As Boolean)
+        Dim TypeClick As eDayType
+        TypeClick = GetClickType()
+        ' This is set before raising the event so handlers can tell a double click from a single
+        ' one.
+        bMouseHol2 = bDoubleClick
+        RaiseEvent MonthDayClick(Me, TypeClick)
+    End Sub
+
+    Private Sub TimerHandler(ByVal sender As Object, ByVal e As EventArgs) Handles eTimer.Tick
+        eTimer.Enabled = False
+        RaiseMonthDayClick(Me, False)
+    End Sub
+
+    ''' <summary>
+    ''' The first click starts a timer set to the system double-click time. A second click before it
+    ''' ticks cancels the timer and reports a double click. So a single click is reported only after
+    ''' that delay.
+    ''' </summary>
+    Private Sub ClickHandler(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Click
+        With eTimer
+            If Not .Enabled Then
+                .Interval = SystemInformation.DoubleClickTime
+                .Enabled = True
+            Else
+                .Enabled = False
+                RaiseMonthDayClick(Me, True)
+            End If
+        End With
+    End Sub
+
+    'fired when the contextmenu pops up
+    'and fires a TapAndHold event
+    Private Sub TapAndHoldHandler(ByVal sender As Object, ByVal e As EventArgs) Handles cmTapAndHold.Popup
+        RaiseEvent TapAndHold(Me)
+    End Sub
+
+    Private Sub MonthDayIndex_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        ' Click carries no coordinates, so the last press is kept here. After a double click it
+        ' holds the second press.
+        ptMousePostion = New Point(e.X, e.Y)
+    End Sub
+
+End Class

@@ -1,0 +1,453 @@
+Option Strict On
+Option Explicit On 
+
+Imports InTheHand.WindowsMobile.PocketOutlook
+
+Public Class frmFerie
+
+#Region " Windows Form Designer generated code "
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
+#End Region
+
+#Region " Module Employés"
+    Private bInitializing As Boolean = True
+    Private aFerie As New ArrayList
+
+#End Region
+
+#Region " Module Globales"
+
+    Private bDisplayedDay() As Boolean
+    Private bOfficialShowHide As Boolean = True
+
+#End Region
+
+#Region " Module Interface"
+
+    Private Sub frmFerie_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        'Window adjust
+        AdjustScreenSize()
+
+        With cboPays.Items
+            .Clear()
+            For Each s As String In sOffCountries
+                .Add(s)
+            Next
+        End With
+        ' bInitializing is still True here, so the year and country changes do not recalculate,
+        ' and the country handler does not reset the area.
+        nudYear.Value = dCurrent.Year
+        cboPays.Text = sOffCountry
+
+        ' This is cleared before the area is restored, so setting the area triggers the single
+        ' CalcFerie and ShowFerie of the load.
+        bInitializing = False
+
+        cboSousPays.Text = sOffArea
+
+        nudYear.Focus()
+
+    End Sub
+
+#End Region
+
+#Region " Module Code"
+
+
+    Private Sub CalcFerie()
+
+        Dim sApptDate As String
+        Dim sdApptDate As Date
+        Dim gh, a, b, c, d, e, m, n As Integer
+        Dim sLabel As String
+
+        'Pâques
+        n = Convert.ToInt32(nudYear.Value)
+        ' This is the four-digit year prefix. Fixed-date holidays append "MMdd" to it.
+        sApptDate = n.ToString("0000")
+        ' Easter is computed from the year offset from 1900. For 2024: a=124, d=10, e=3, m=24, and
+        ' c=1-(162 Mod 7)=0, so Easter falls on 0+31 = 31 March.
+        a = n - 1900
+        d = a Mod 19
+        e = (7 * d + 1) \ 19
+        m = (11 * d + 4 - e) Mod 29
+        c = 25 - m - (a + a \ 4 + 31 - m) Mod 7
+
+        aFerie.Clear()
+
+        ' A positive c is a day in April. Zero or a negative c is counted back into March as c+31.
+        sdApptDate = DateSerial(n, CType(IIf(c > 0, 4, 3), Integer), CType(IIf(c > 0, c, c + 31), Integer))
+        With aFerie
+            ' Each entry is "yyyyMMdd", CR, a flag, CR, the label. A flag of "1" means the day is
+            ' ticked and written. A flag of "0" means it is optional and unticked.
+            .Add(sdApptDate.ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Pâques")
+            .Add(sdApptDate.AddDays(1).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Lundi de Pâques")
+            Select Case sOffCountry
+                Case "France", "Belgique", "Suisse", "Luxembourg"
+                    .Add(sApptDate & "0101" & Chr(13) & "1" & Chr(13) & "Jour de l'An")
+                    .Add(sApptDate & "0501" & Chr(13) & "1" & Chr(13) & "Fête du travail")
+                    .Add(sdApptDate.AddDays(39).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Ascension")
+                    .Add(sdApptDate.AddDays(49).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Pentecôte")
+                    .Add(sdApptDate.AddDays(50).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Lundi Pentecôte")
+                    .Add(sApptDate & "1225" & Chr(13) & "1" & Chr(13) & "Noël")
+                    Select Case sOffCountry
+                        Case "France"
+                            .Add(sApptDate & "0508" & Chr(13) & "1" & Chr(13) & "Victoire 1945")
+                            .Add(sApptDate & "0714" & Chr(13) & "1" & Chr(13) & "Fête Nationale")
+                            .Add(sApptDate & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
+                            .Add(sApptDate & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
+                            .Add(sApptDate & "1111" & Chr(13) & "1" & Chr(13) & "Armistice 1918")
+                            ' Index 0 is "<Toutes>", so areas 0 and 2 both include the Alsace
+                            ' Moselle days.
+                            gh = cboSousPays.SelectedIndex
+                            If gh = 0 Or gh = 2 Then
+                                .Add(sApptDate & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
+                                .Add(sdApptDate.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Vendredi Saint")
+                            End If
+                        Case "Belgique"
+                            .Add(sApptDate & "1102" & Chr(13) & "0" & Chr(13) & "Fête des Morts")
+                            gh = cboSousPays.SelectedIndex
+                            ' Index 0 ("<Toutes>") adds the holidays of all three communities.
+                            If gh = 0 Or gh = 1 Then .Add(sApptDate & "0929" & Chr(13) & "1" & Chr(13) & "Comm. Francoph.")
+                            If gh = 0 Or gh = 2 Then .Add(sApptDate & "0711" & Chr(13) & "1" & Chr(13) & "Comm. Flamande")
+                            If gh = 0 Or gh = 3 Then .Add(sApptDate & "1115" & Chr(13) & "1" & Chr(13) & "Comm. Germano.")
+                            .Add(sApptDate & "0721" & Chr(13) & "1" & Chr(13) & "Fête Nationale")
+                            .Add(sApptDate & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
+                            .Add(sApptDate & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
+                            .Add(sApptDate & "1111" & Chr(13) & "1" & Chr(13) & "Armistice 1918")
+                        Case "Luxembourg"
+                            .Add(sdApptDate.AddDays(-48).ToString("yyyyMMdd") & Chr(13) & "0" & Chr(13) & "Carnaval")
+                            .Add(sApptDate & "0623" & Chr(13) & "1" & Chr(13) & "Anniv. Indépend.")
+                            .Add(sApptDate & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
+                            .Add(sApptDate & "0901" & Chr(13) & "1" & Chr(13) & "Kermesse Lux.")
+                            .Add(sApptDate & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
+                            .Add(sApptDate & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
+                        Case "Suisse"
+                            .Add(sApptDate & "0102" & Chr(13) & "1" & Chr(13) & "Berchtoldstag")
+                            .Add(sApptDate & "0106" & Chr(13) & "1" & Chr(13) & "Épiphanie")
+                            .Add(sdApptDate.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Vendredi Saint")
+                            .Add(sApptDate & "0522" & Chr(13) & "1" & Chr(13) & "Journ. du Seigneur")
+                            .Add(sApptDate & "0801" & Chr(13) & "1" & Chr(13) & "Fête de la Confédér.")
+                            .Add(sApptDate & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
+                    End Select
+                Case "Québec"
+                    Dim dh As Date
+                    Dim sDate, sLabel2 As String
+                    sLabel2 = "Jour de l'An"
+                    sDate = CStr("01-01-" & n)
+                    dh = Convert.ToDateTime(sDate)
+                    gh = dh.DayOfWeek
+                    ' DayOfWeek counts Sunday as 0 and Saturday as 6. A Sunday holiday moves 1 day
+                    ' and a Saturday holiday moves 2 days, so both land on Monday.
+                    a = CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))
+                    .Add(Convert.ToDateTime(sDate).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Repos du Nouvel An"
+                    sDate = CStr("02-01-" & n)
+                    ' gh is still the weekday of 1 January. If the 1st is Friday or Saturday, the
+                    ' 2nd moves 2 days; if Sunday, it moves 1 day to Tuesday, past the Monday
+                    ' given to the 1st.
+                    a = CInt(IIf(gh = 5, 2, IIf(gh = 6, 2, IIf(gh = 0, 1, 0))))
+                    .Add(Convert.ToDateTime(sDate).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Vendredi Saint"
+                    .Add(sdApptDate.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Jour Nat. des Patriotes"
+                    sDate = CStr("25-05-" & n)
+                    dh = Convert.ToDateTime(sDate)
+                    gh = dh.DayOfWeek
+                    ' This is the Monday strictly before 25 May. For Wednesday (3), 1-3 = -2 gives
+                    ' 23 May. For Monday (1), -6-1 = -7 gives 18 May.
+                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh < 2, -6, 1)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Fête Nat. du Québec"
+                    sDate = CStr("24-06-" & n)
+                    dh = Convert.ToDateTime(sDate)
+                    gh = dh.DayOfWeek
+                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Jour du Canada"
+                    sDate = CStr("01-07-" & n)
+                    dh = Convert.ToDateTime(sDate)
+                    gh = dh.DayOfWeek
+                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Fête du travail"
+                    sDate = CStr("01-09-" & n)
+                    dh = Convert.ToDateTime(sDate)
+                    gh = dh.DayOfWeek
+                    ' This is the first Monday of September. Sunday gives +1, Monday gives 0, and
+                    ' Tuesday (2) gives 8-2 = 6, which is the 7th.
+                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh < 2, 1, 8)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Action de Grâces"
+                    sDate = CStr("01-10-" & n)
+                    dh = Convert.ToDateTime(sDate)
+                    gh = dh.DayOfWeek
+                    ' This is the second Monday of October. Monday gives +7, which is the 8th.
+                    ' Tuesday gives 15-2 = 13, which is the 14th.
+                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh < 2, 8, 15)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Jour du Souvenir"
+                    sDate = CStr("11-11-" & n)
+                    dh = Convert.ToDateTime(sDate)
+                    gh = dh.DayOfWeek
+                    a = CInt(IIf(gh = 6, 2, IIf(gh = 0, 1, 0)))
+                    .Add(Convert.ToDateTime(sDate).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Noël"
+                    sDate = CStr("25-12-" & n)
+                    dh = Convert.ToDateTime(sDate)
+                    gh = dh.DayOfWeek
+                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    sLabel2 = "Lendemain de Noël"
+                    sDate = CStr("26-12-" & n)
+                    a = CInt(IIf(gh = 5, 2, IIf(gh = 6, 2, IIf(gh = 0, 1, 0))))
+                    .Add(Convert.ToDateTime(sDate).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+            End Select
+        End With
+        ' Because every entry starts with yyyyMMdd, sorting the strings orders them by date.
+        ' bDisplayedDay must be rebuilt after the sort, because it is indexed in parallel with
+        ' aFerie.
+        aFerie.Sort()
+        ' The two Easter entries are always added, so the upper bound is never below 1.
+        ReDim bDisplayedDay(aFerie.Count - 1)
+        For g As Integer = 0 To bDisplayedDay.GetUpperBound(0)
+            bDisplayedDay(g) = True
+        Next
+
+    End Sub
+
+    Private Sub ShowFerie()
+
+        Dim s As String
+        Dim gh As Integer
+        Dim item As ListViewItem
+        Dim sFormatDayNumber As String = "d MMM"
+        Dim sFormatDayOfWeek As String = "ddd"
+        Dim dApptDate As Date
+
+        lvFerie.Items.Clear()
+        lvFerie.BeginUpdate()
+        For gh = 0 To aFerie.Count - 1
+            s = aFerie(gh).ToString
+            Dim sa() As String = s.Split(Chr(13))
+
+            ' When bOfficialShowHide is False, only entries flagged "1" are listed. Every entry,
+            ' shown or not, records its visibility at the same index.
+            If bOfficialShowHide Or sa(1) = "1" Then
+                bDisplayedDay(gh) = True
+                item = New ListViewItem
+                With item
+                    Dim sDate As String = sa(0)
+                    dApptDate = dmy2Date(CInt(sDate.Substring(6, 2)), CInt(sDate.Substring(4, 2)), CInt(sDate.Substring(0, 4)))
+                    .SubItems.Add(dApptDate.ToString(sFormatDayOfWeek))
+                    .SubItems.Add(dApptDate.ToString(sFormatDayNumber))
+                    .Checked = (sa(1) = "1")
+                    .Text = sa(2)
+                    lvFerie.Items.Add(item)
+                End With
+            Else
+                bDisplayedDay(gh) = False
+            End If
+        Next
+
+        AjustColumns(lvFerie, -1)
+        lvFerie.EndUpdate()
+
+    End Sub
+
+    Private Sub GenererFeries()
+
+        Dim s() As String
+        Dim d, m As String
+        Dim bFerie As Boolean
+        Dim iC, iDay, iMonth, iYear As Integer
+        Dim sLabel As String
+        Dim dApptDate As Date
+        Dim dM As MonthDayIndex
+
+        d = dCurrent.ToString("MM")
+        m = dCurrent.ToString("yyyy")
+        iC = 0
+
+        PopupPO("Jours Fériés")
+
+        iYear = Convert.ToInt32(nudYear.Value)
+        For Each sfr As String In aFerie
+            ' Hidden entries are skipped entirely, so their calendar days are left untouched.
+            If bDisplayedDay(iC) Then
+                s = sfr.Split(Chr(13))
+                bFerie = (s(1) = "1")
+                sfr = s(0)
+                iMonth = CInt(sfr.Substring(4, 2))
+                iDay = CInt(sfr.Substring(6, 2))
+                sLabel = s(2)
+
+                ' The year comes from nudYear, not from the entry string, so it must still match
+                ' the year that CalcFerie used.
+                dApptDate = dmy2Date(iDay, iMonth, iYear)
+
+                If bFerie Then
+                    ' Existing appointments on that date are removed before the new one is added,
+                    ' so regenerating the same year does not duplicate it.
+                    DeleteAppointments(dApptDate, "="c, dApptDate, "CREPMAXQIDUNGKF")
+                    poAppointment = poSession.Appointments.Items.AddNew
+                    With poAppointment
+                        .Body = "{F}"
+                        Dim sTemp As String = CStr(IIf(bActionGetActionLabel(16), sActionLabel(16), sApptLabel(16)))
+                        ' A "%" in the template is replaced by the holiday label. A template
+                        ' without "%" is used unchanged for every day.
+                        .Subject = CStr(IIf(sTemp.IndexOf("%"c) < 0, sTemp, sTemp.Replace("%", sLabel)))
+                        .Categories = sActionCat(16)
+                        .Sensitivity = CType(iActionSensitivity(16), Sensitivity)
+                        .BusyStatus = CType(iActionBusyStatus(16), BusyStatus)
+                        .AllDayEvent = True
+                        .Start = dApptDate
+                        .End = dApptDate
+                        .ReminderDialog = False
+                        .ReminderSet = False
+                        .Update()
+                    End With
+                Else
+                    ' An unticked day only has its entries deleted; nothing is created.
+                    DeleteAppointments(dApptDate, "="c, dApptDate, "F")
+                End If
+
+                'Calendar
+                SetAppointmentValueAsFerie(dApptDate.Year, dApptDate.Month, dApptDate.Day, bFerie)
+                ' The in-memory month grid is updated only when the generated year and month match
+                ' dCurrent.
+                If dCurrent.Year = iYear And dCurrent.Month = iMonth Then
+                    dM = CType(MyMonthDaysArray.DayNr(iDay), MonthDayIndex)
+                    dM.Ferie = bFerie
+                End If
+            End If
+            ' iC must advance for every entry, hidden or not, to stay aligned with bDisplayedDay.
+            iC = iC + 1
+        Next
+
+        PopupPO("")
+
+    End Sub
+
+#End Region
+
+#Region " Module Controls"
+
+
+    Private Sub cboPays_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboPays.SelectedIndexChanged
+
+        ' CalcFerie reads sOffCountry, not the combo, so it must be set before the area change
+        ' recalculates.
+        sOffCountry = cboPays.Text
+
+        cboSousPays.Items.Clear()
+        cboSousPays.Items.Add("<Toutes>")
+        Select Case sOffCountry
+            Case "France"
+                cboSousPays.Items.Add("Général")
+                cboSousPays.Items.Add("Alsace Moselle")
+            Case "Belgique"
+                cboSousPays.Items.Add("Franc.")
+                cboSousPays.Items.Add("Néerl.")
+                cboSousPays.Items.Add("German.")
+            Case "Suisse"
+            Case "Québec"
+            Case "Luxembourg"
+            Case Else
+        End Select
+        ' Selecting "<Toutes>" raises the area handler, which recalculates for the new country.
+        If Not bInitializing Then cboSousPays.SelectedIndex = 0
+
+    End Sub
+
+    Private Sub cboSousPays_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboSousPays.SelectedIndexChanged
+
+        If Not bInitializing Then
+            sOffArea = cboSousPays.Text
+            CalcFerie()
+            ShowFerie()
+        End If
+
+    End Sub
+
+    Private Sub lvFerie_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles lvFerie.ItemCheck
+
+        ' e.Index is a row of the list, not an index into aFerie, because hidden entries shift the
+        ' rows. The entry is therefore found by its label, and the first matching label wins, so
+        ' labels must stay unique within one year.
+        Dim item As ListViewItem = lvFerie.Items(e.Index)
+        Dim iC As Integer
+        For iC = 0 To aFerie.Count - 1
+            Dim s As String = aFerie(iC).ToString
+            Dim sa() As String = s.Split(Chr(13))
+            If item.Text = sa(2) Then
+                ' Only the flag is rewritten. The flag decides both whether the day is shown while
+                ' hiding and whether it is created or deleted on generation.
+                aFerie(iC) = sa(0) & Chr(13) & ((IIf(CBool(e.NewValue), "1", "0")).ToString) & Chr(13) & sa(2)
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Private Sub nudYear_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudYear.ValueChanged
+
+        If Not bInitializing Then
+            CalcFerie()
+            ShowFerie()
+        End If
+
+    End Sub
+
+    Private Sub butCurrentDate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butCurrentDate.Click
+
+        With nudYear
+            ' The button toggles between today's year and dCurrent's year. If they are equal, it
+            ' just reselects the same year.
+            If .Value = CType(Today.Year, Decimal) Then
+                .Value = CType(dCurrent.Year, Decimal)
+            Else
+                .Value = CType(Today.Year, Decimal)
+            End If
+        End With
+
+    End Sub
+
+    Private Sub mnuGenerer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuGenerer.Click
+        GenererFeries()
+    End Sub
+
+    Private Sub mnuShowHide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuShowHide.Click
+        bOfficialShowHide = Not bOfficialShowHide
+        ' The menu shows the action the next click performs: "Cacher" while optional days are
+        ' shown.
+        mnuShowHide.Text = IIf(bOfficialShowHide, "Cacher", "Montrer").ToString
+        ShowFerie()
+    End Sub
+
+    Private Sub mnuHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHelp.Click
+        CallHelp("Help\HelpMenuJfVac.html#MenuJoursFeries")
+    End Sub
+
+    Private Sub frmFerie_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+
+        'Window adjust
+        AdjustScreenSize()
+
+    End Sub
+
+    Private Sub AdjustScreenSize()
+
+        'Window adjust
+        With lvFerie
+            .Height = Me.Height - .Top
+            .Width = Me.Width
+        End With
+
+    End Sub
+
+#End Region
+
+End Class
