@@ -165,23 +165,23 @@ Public Class MonthDayIndex
             ' Panel colour shows how many of the three zones are on holiday. In VB And binds
             ' tighter than Or, so this means any two.
             If Vacance And Vacance2 And Vacance3 Then
-                .Parent.BackColor = cColorB(Action.ACTION_CURRENT_SYSTEM_DAY)
+                .Parent.BackColor = cColorB(Action.ACTION_VACANCE3Z)
             ElseIf Vacance And Vacance2 Or Vacance And Vacance3 Or Vacance2 And Vacance3 Then
-                .Parent.BackColor = cColorB(Action.ACTION_TWO_SYSTEMS_DAY)
+                .Parent.BackColor = cColorB(Action.ACTION_VACANCE2Z)
             ElseIf Vacance Then
-                .Parent.BackColor = cColorB(Action.ACTION_SYSTEM_1_DAY)
+                .Parent.BackColor = cColorB(Action.ACTION_VACANCE)
             ElseIf Vacance2 Then
-                .Parent.BackColor = cColorB(Action.ACTION_SYSTEM_2_DAY)
+                .Parent.BackColor = cColorB(Action.ACTION_VACANCE2)
             ElseIf Vacance3 Then
-                .Parent.BackColor = cColorB(Action.ACTION_SYSTEM_3_DAY)
+                .Parent.BackColor = cColorB(Action.ACTION_VACANCE3)
             Else
-                .Parent.BackColor = cColorB(Action.ACTION_NAVIGATION_DAY)
+                .Parent.BackColor = cColorB(Action.ACTION_BORDURE_NON_VACANCE)
             End If
 
             ' A public holiday overrides every absence colour.
             If Ferie Then
-                .BackColor = cColorB(Action.ACTION_SELRIVAN_GENERIC_DAY)
-                .ForeColor = cColorF(Action.ACTION_SELRIVAN_GENERIC_DAY)
+                .BackColor = cColorB(Action.ACTION_FERIE)
+                .ForeColor = cColorF(Action.ACTION_FERIE)
             Else
                 ' Same code in both halves gives that code, or the working-day default if empty.
                 ' One empty half gives the other half's code. Two different codes give the mixed
@@ -203,8 +203,8 @@ Public Class MonthDayIndex
                             .BackColor = cColorB(mTypeM)
                             .ForeColor = cColorF(mTypeM)
                         Else
-                            .BackColor = cColorB(Action.ACTION_MIX_ACTION)
-                            .ForeColor = cColorF(Action.ACTION_MIX_ACTION)
+                            .BackColor = cColorB(Action.ACTION_MIXTE)
+                            .ForeColor = cColorF(Action.ACTION_MIXTE)
                         End If
                     End If
 
@@ -217,7 +217,7 @@ Public Class MonthDayIndex
             iDisplayType = mDayNr.ToString.PadRight(2, Chr(160))
 
             iDisplayType = iDisplayType & Chr(160) & _
-            IIf(mFerie, cAction1Letter(Action.ACTION_SELRIVAN_GENERIC_DAY), Chr(160)).ToString & Chr(13) & Chr(10)
+            IIf(mFerie, cAction1Letter(Action.ACTION_FERIE), Chr(160)).ToString & Chr(13) & Chr(10)
 
             ' Item 2 means the same code and no report: the two-letter code. Item 1 means the same
             ' code and the same report: one letter plus the report. Item 0 means anything else:

@@ -95,7 +95,7 @@ Partial Class frmFerie
         'nudYear
         '
         Me.nudYear.Location = New System.Drawing.Point(0, 0)
-        Me.nudYear.Maximum = New Decimal(New Integer() {2020, 0, 0, 0})
+        Me.nudYear.Maximum = New Decimal(New Integer() {2100, 0, 0, 0})
         Me.nudYear.Minimum = New Decimal(New Integer() {1990, 0, 0, 0})
         Me.nudYear.ReadOnly = True
         Me.nudYear.Size = New System.Drawing.Size(60, 22)

@@ -42,7 +42,7 @@ Partial Public Class frmMain
         Me.Visible = False
 
         ' Initialize other application globals.
-        sAppPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        sAppPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         sAppPath = AddSlash(sAppPath)
 
         sMyDocsPath = GetSpecialFolderPath(ceFolders.MY_DOCUMENTS)
@@ -578,13 +578,13 @@ Partial Public Class frmMain
                             Outlook.PopupPO("Création")
                             With poSession.Appointments.Items.AddNew
                                 .Body = "{F}"
-                                verb = CType(IIf(bActionGetActionLabel(Action.ACTION_FRAC), sApptLabel(Action.ACTION_FRAC), sActionLabel(Action.ACTION_FRAC)), String)
+                                verb = CType(IIf(bActionGetActionLabel(Action.ACTION_FERIE), sApptLabel(Action.ACTION_FERIE), sActionLabel(Action.ACTION_FERIE)), String)
                                 ' Any '%' placeholder in the label is shown as '?' because no
                                 ' count applies to a public holiday.
                                 .Subject = verb.Replace("%", "?")
-                                .Categories = sActionCat(Action.ACTION_FRAC)
-                                .Sensitivity = iActionSensitivity(Action.ACTION_FRAC)
-                                .BusyStatus = iActionBusyStatus(Action.ACTION_FRAC)
+                                .Categories = sActionCat(Action.ACTION_FERIE)
+                                .Sensitivity = iActionSensitivity(Action.ACTION_FERIE)
+                                .BusyStatus = iActionBusyStatus(Action.ACTION_FERIE)
                                 .Start = Outlook.dmy2Date(MonthDay.DayNr, dCurrent.Month, dCurrent.Year)
                                 .End = .Start
                                 .AllDayEvent = True
@@ -1044,8 +1044,8 @@ Partial Public Class frmMain
 
     Private Sub ShowBottom(ByVal bShow As Boolean)
         cboAction.Visible = bShow
-        lblPostpone.Visible = bShow
-        cboPostpone.Visible = bShow
+        lblPostpone.Visible = bShow And bActionPostpone(eCurrentActionMain)
+        cboPostpone.Visible = bShow And bActionPostpone(eCurrentActionMain)
         lblActionRange.Visible = bShow
     End Sub
 

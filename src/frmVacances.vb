@@ -40,6 +40,11 @@ Public Class frmVacances
     ''' </summary>
     Private iCurrentHolArea As Integer = 0
 
+    ''' <summary>
+    ''' The comparison character that DeleteAppointments takes: a period includes both its ends.
+    ''' </summary>
+    Private Const cRec_Holiday As Char = "]"c
+
     Public Sub New()
         MyBase.New()
 

@@ -771,15 +771,15 @@ Module modData
                         bActionDeduction(eAction) = False
                     Next
                     '.. Restore standard behavior
-                    bActionDeduction(Action.ACTION_HOLIDAYS) = True             'V ou Z ou G
-                    bActionDeduction(Action.ACTION_DAYOFF) = True               'D
-                    bActionDeduction(Action.ACTION_SUNDAY) = True               'D
-                    bActionDeduction(Action.ACTION_SUNDAY2) = True              'D
+                    bActionDeduction(Action.ACTION_CONGE) = True             'V ou Z ou G
+                    bActionDeduction(Action.ACTION_RTT_SALARIE) = True               'D
+                    bActionDeduction(Action.ACTION_RTT_ENTREPRISE) = True               'D
+                    bActionDeduction(Action.ACTION_FERIE) = True              'D
                     ' Upgrade for format 4 and older, on full loads only: fixed definitions for
                     ' the two strike actions, letters G and K.
                     If iContent = iLoadConfig.LOAD_CONFIG_ALL AndAlso bFormat_4 Then
                         '. Since Rev.1417, inverse meaning of V2/Z : Working day
-                        iAction = Action.ACTION_HOLIDAYNOTWORKED
+                        iAction = Action.ACTION_GREVE_NON_PAYEE
                         If iContent <> iLoadConfig.LOAD_CONFIG_ACCUMULATIONS Then
                             cColorB(iAction) = Color.Yellow
                             cColorF(iAction) = Color.Black
@@ -795,7 +795,7 @@ Module modData
                         sAction2Letters(iAction) = "Gv"
                         sActionHeader(iAction) = "GrèveNP"
 
-                        iAction = Action.ACTION_COMPANYHOLIDAY
+                        iAction = Action.ACTION_GREVE_PAYEE
                         If iContent <> iLoadConfig.LOAD_CONFIG_ACCUMULATIONS Then
                             cColorB(iAction) = Color.Yellow
                             cColorF(iAction) = Color.Blue
@@ -814,7 +814,7 @@ Module modData
 
                     '.. Add official actions missing in the .ini file read
                     If iErrorCode = ErrorCode.ERROR_NONE And bFormat_7 Then
-                        iAction = Action.ACTION_WORKED
+                        iAction = Action.ACTION_TRAVAILLE
                         cColorB(iAction) = Color.White
                         cColorF(iAction) = Color.Black
                         bActionGetActionLabel(iAction) = False
@@ -828,7 +828,7 @@ Module modData
                         sAction2Letters(iAction) = "Tr"
                         sActionHeader(iAction) = "Trav"
 
-                        iAction = Action.ACTION_MONTHCOUNT
+                        iAction = Action.ACTION_DEDUCTION
                         cColorB(iAction) = Color.White
                         cColorF(iAction) = Color.Black
                         bActionGetActionLabel(iAction) = False
@@ -842,7 +842,7 @@ Module modData
                         sAction2Letters(iAction) = "T2"
                         sActionHeader(iAction) = "T217"
 
-                        iAction = Action.ACTION_NONWORKEDWE
+                        iAction = Action.ACTION_NON_TRAVAILLE
                         cColorB(iAction) = Color.Gray
                         cColorF(iAction) = Color.Black
                         bActionGetActionLabel(iAction) = False
@@ -856,7 +856,7 @@ Module modData
                         sAction2Letters(iAction) = "WE"
                         sActionHeader(iAction) = ""
 
-                        iAction = Action.ACTION_MIXED
+                        iAction = Action.ACTION_MIXTE
                         cColorB(iAction) = Color.Pink
                         cColorF(iAction) = Color.Black
                         bActionGetActionLabel(iAction) = False
@@ -870,7 +870,7 @@ Module modData
                         sAction2Letters(iAction) = "Mx"
                         sActionHeader(iAction) = ""
 
-                        iAction = Action.ACTION_VSZONE1
+                        iAction = Action.ACTION_VACANCE
                         cColorB(iAction) = Color.FromArgb(Convert.ToInt32( _
                          "FF0080FF", 16))
                         cColorF(iAction) = Color.Black
@@ -886,7 +886,7 @@ Module modData
                         sAction2Letters(iAction) = "V1"
                         sActionHeader(iAction) = ""
 
-                        iAction = Action.ACTION_VSZONE2
+                        iAction = Action.ACTION_VACANCE2
                         cColorB(iAction) = Color.FromArgb(Convert.ToInt32( _
                          "FF8080FF", 16))
                         cColorF(iAction) = Color.Black
@@ -902,7 +902,7 @@ Module modData
                         sAction2Letters(iAction) = "V2"
                         sActionHeader(iAction) = ""
 
-                        iAction = Action.ACTION_VSZONE3
+                        iAction = Action.ACTION_VACANCE3
                         cColorB(iAction) = Color.FromArgb(Convert.ToInt32( _
                          "FF8000FF", 16))
                         cColorF(iAction) = Color.Black
@@ -918,7 +918,7 @@ Module modData
                         sAction2Letters(iAction) = "V3"
                         sActionHeader(iAction) = ""
 
-                        iAction = Action.ACTION_VSZONE12
+                        iAction = Action.ACTION_VACANCE2Z
                         cColorB(iAction) = Color.FromArgb(Convert.ToInt32( _
                          "FF0000FF", 16))
                         cColorF(iAction) = Color.Black
@@ -933,7 +933,7 @@ Module modData
                         sAction2Letters(iAction) = "V6"
                         sActionHeader(iAction) = ""
 
-                        iAction = Action.ACTION_VSZONE123
+                        iAction = Action.ACTION_VACANCE3Z
                         cColorB(iAction) = Color.FromArgb(Convert.ToInt32( _
                          "FF00FFFF", 16))
                         cColorF(iAction) = Color.Black
@@ -948,7 +948,7 @@ Module modData
                         sAction2Letters(iAction) = "V7"
                         sActionHeader(iAction) = ""
 
-                        iAction = Action.ACTION_NOTVS
+                        iAction = Action.ACTION_BORDURE_NON_VACANCE
                         cColorB(iAction) = Color.Black
                         cColorF(iAction) = Color.Black
                         bActionGetActionLabel(iAction) = False
