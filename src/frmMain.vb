@@ -1015,7 +1015,7 @@ Partial Public Class frmMain
             ShowBottom(True)
         Else
 
-            pnlForm.Visible = False
+            pnlForm.SuspendLayout()
 
             ' On a short screen, the 268 px panel either shows its top (controls at the bottom
             ' hidden) or is shifted up to reveal its bottom. With a 240 px screen, Top becomes 240
@@ -1032,7 +1032,7 @@ Partial Public Class frmMain
                 ShowBottom(False)
             End If
 
-            pnlForm.Visible = True
+            pnlForm.ResumeLayout()
         End If
     End Sub
 

@@ -490,7 +490,7 @@ Public Class frmTypes
     Private Sub AdjustScreenLayout(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim iBottom As Integer
         If Not (bShowTop And bShowBottom) Then
-            pnlForm.Visible = False
+            pnlForm.SuspendLayout()
             If bShowBottom Then
                 With lblActionUsed
                     ' The panel is shifted up so the used and displayed row ends at the usable
@@ -503,7 +503,7 @@ Public Class frmTypes
                 pnlForm.Top = 0
                 pnlForm.Height = iScreenHeight - 26 - 26
             End If
-            pnlForm.Visible = True
+            pnlForm.ResumeLayout()
         End If
 
         If bShowTop Then
