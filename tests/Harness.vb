@@ -128,9 +128,16 @@ Public Class Dialogs
                 busy.Add(f)
                 Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                 Seen.Add(f.Text & "|" & If(fi Is Nothing, "", CStr(fi.GetValue(f))))
+                ' A timer does not tick again inside its own tick: another one answers the dialogs
+                ' that the handler opens.
+                Dim nested As New Timer
+                nested.Interval = 50
+                AddHandler nested.Tick, AddressOf tmr_Tick
+                nested.Start()
                 Dim r As DialogResult = If(handlers.Count > 0, handlers.Dequeue()(f), DialogResult.OK)
-                busy.Remove(f)
                 If r <> DialogResult.None Then f.DialogResult = r
+                nested.Dispose()
+                busy.Remove(f)
                 Exit For
             End If
         Next
