@@ -113,8 +113,8 @@ Module modFileApp
         End Function
         'Modification Report Matin ou Aprem
         Public Sub SetReportM(ByVal cPeriod As Char)
-            ' Only "-" and "+" change the byte, and any other character leaves it as is. Bits are
-            ' only ever set here, never cleared, so the record must start from zero.
+            ' The report bits are replaced: "-" and "+" set one, any other character leaves none.
+            byM = byM And Not (kbitPrevPeriod Or kbitNextPeriod)
             Select Case cPeriod
                 Case "-"c    'report précédent
                     byM = byM Or kbitPrevPeriod
@@ -124,6 +124,7 @@ Module modFileApp
         End Sub
 
         Public Sub SetReportA(ByVal cPeriod As Char)
+            byA = byA And Not (kbitPrevPeriod Or kbitNextPeriod)
             Select Case cPeriod
                 Case "-"c   'report précédent
                     byA = byA Or kbitPrevPeriod
@@ -149,14 +150,14 @@ Module modFileApp
         End Function
         'Modification action M A
         Public Sub SetTypeM(ByVal eAction As Action)
-            ' This ORs into the existing bits, so the type field must be zero beforehand to store
-            ' the letter unchanged. Only letters with codes 32..95 fit in the 6 bits.
-            byM = byM Or (Asc(cKeyAction1LetterAll(eAction)) - 32)
+            ' The type field is replaced and the report bits kept. Only letters with codes 32..95
+            ' fit in the 6 bits.
+            byM = (byM And Not kbitType) Or (Asc(cKeyAction1LetterAll(eAction)) - 32)
         End Sub
 
         Public Sub SetTypeA(ByVal eAction As Action)
             ' Subtraction binds tighter than Or, so this stores the same value as SetTypeM.
-            byA = byA Or Asc(cKeyAction1LetterAll(eAction)) - 32
+            byA = (byA And Not kbitType) Or Asc(cKeyAction1LetterAll(eAction)) - 32
         End Sub
 
     End Structure

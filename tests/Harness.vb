@@ -112,6 +112,7 @@ Public Class Dialogs
     Public ReadOnly Seen As New List(Of String)
     Private ReadOnly handlers As New Queue(Of Func(Of Form, DialogResult))
     Private ReadOnly busy As New List(Of Form)
+    Private ReadOnly handled As New List(Of Form)
     Private WithEvents tmr As New Timer
 
     Public Sub New(ByVal ParamArray answers() As Func(Of Form, DialogResult))
@@ -126,6 +127,7 @@ Public Class Dialogs
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f.Modal AndAlso f.Visible AndAlso Not busy.Contains(f) Then
                 busy.Add(f)
+                If Not handled.Contains(f) Then handled.Add(f)
                 Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                 Seen.Add(f.Text & "|" & If(fi Is Nothing, "", CStr(fi.GetValue(f))))
                 ' A timer does not tick again inside its own tick: another one answers the dialogs
@@ -143,8 +145,15 @@ Public Class Dialogs
         Next
     End Sub
 
+    ''' <summary>
+    ''' Also disposes the dialogs, which the program leaves to the finalizer: under Mono an owned
+    ''' form finalized when the test run ends throws.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         tmr.Stop()
+        For Each f As Form In handled
+            f.Dispose()
+        Next
     End Sub
 
 End Class

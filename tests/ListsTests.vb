@@ -1,0 +1,127 @@
+Imports System.Net
+Imports P = GarroNo.Tests.ProgramFixture
+
+<Collection("Program")>
+Public Class ListsTests
+
+    Private Shared Function Texts(ByVal item As ListViewItem) As String
+        Return String.Join("|", item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
+    End Function
+
+    Private Shared Function Count(ByVal sQuery As String) As Integer
+        Return Outlook.poSession.Appointments.Items.Restrict(sQuery).Count
+    End Function
+
+    <Fact>
+    Public Sub CumulsCountExportAndChooseAMonth()
+        Dim frm As frmMain = P.StartMain()
+        P.ShowMonth(frm, 2027, 3)
+        P.Morning(4)
+        P.Afternoon(9)
+        frm.cboAction.SelectedIndex = 4
+        P.Morning(10)
+        P.Morning(10)
+        P.Tap(11, 26, 6)
+        P.ShowMonth(frm, 2027, 4)
+        frm.cboAction.SelectedIndex = 0
+        P.Morning(5)
+        P.Afternoon(5)
+        Dim sSeen As New List(Of String)
+        Using New Dialogs(Function(f)
+                              With CType(f, frmCumuls)
+                                  sSeen.Add(.nudYear.Value.ToString)
+                                  sSeen.Add(String.Join("|", .lvCumuls.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text)))
+                                  sSeen.Add(Texts(.lvCumuls.Items(2)))
+                                  sSeen.Add(Texts(.lvCumuls.Items(12)))
+                                  .nudYear.Value = 2028
+                                  sSeen.Add(Texts(.lvCumuls.Items(12)))
+                                  .nudYear.Value = 2027
+                                  .miExport.PerformClick()
+                                  .miExportDetails.PerformClick()
+                                  .lvCumuls.Items(3).Selected = True
+                              End With
+                              Return DialogResult.OK
+                          End Function)
+            frm.miCumuls.PerformClick()
+        End Using
+        Dim sEmpty As String = "||||||||||||||||"
+        Assert.Equal(New String() {"2027", "m|Cp|Rs|Re|Rc|Ma|An|Ex|Fr|Fo|Dé|Ré|Ns|Gv|Kp|Tx|Fé|Rh",
+                                   "Mar|4||||0,5|||||||||||1|", "Total|5||||0,5|||||||||||1|", "Total" & sEmpty & "|"}, sSeen)
+        Dim sTable() As String = File.ReadAllLines(P.DataFile("Congés-2027.csv"))
+        Assert.Equal(14, sTable.Length)
+        Assert.Equal("m;Cp;Rs;Re;Rc;Ma;An;Ex;Fr;Fo;Dé;Ré;Ns;Gv;Kp;Tx;Fé;Rh", sTable(0))
+        Assert.Equal("Avr;1;;;;;;;;;;;;;;;;", sTable(4))
+        Assert.Equal(New String() {"04/03/2027;C;C;;;;", "05/03/2027;C;C;;;;", "08/03/2027;C;C;;;;", "09/03/2027;C;C;;;;",
+                                   "10/03/2027;M;;;;;", "11/03/2027;;;F;;;", "05/04/2027;C;C;;;;"},
+                     File.ReadAllLines(P.DataFile("Congés-2027.Détails.csv")))
+        Assert.Equal(DateSerial(2027, 4, 1), dCurrent)
+        Assert.Equal(13 - 4, frm.dudMonth.SelectedIndex)
+        Assert.Equal(Action.ACTION_CONGE, P.Cell(5).TypeM)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PublicHolidaysListHideAndGenerate()
+        Dim frm As frmMain = P.StartMain()
+        P.ShowMonth(frm, 2027, 5)
+        P.Morning(6)
+        P.Afternoon(6)
+        Dim sSeen As New List(Of String)
+        Using New Dialogs(Function(f)
+                              With CType(f, frmFerie)
+                                  sSeen.Add(.lvFerie.Items.Count.ToString)
+                                  sSeen.Add(Texts(.lvFerie.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Ascension")))
+                                  .lvFerie.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Lundi Pentecôte").Checked = False
+                                  .mnuShowHide.PerformClick()
+                                  sSeen.Add(.lvFerie.Items.Count & .mnuShowHide.Text)
+                                  .mnuGenerer.PerformClick()
+                                  .butCurrentDate.PerformClick()
+                                  sSeen.Add(.nudYear.Value.ToString)
+                              End With
+                              Return DialogResult.OK
+                          End Function)
+            frm.miFerie.PerformClick()
+        End Using
+        Assert.Equal(New String() {"15", "Ascension|jeu.|6 mai", "14Montrer", CStr(IIf(Today.Year = 2027, 2027, Today.Year))}, sSeen)
+        Assert.Equal(14, Count("[Start] >= ""01/01/2027"" AND [Start] <= ""31/12/2027"" AND [Body] = ""{F}"""))
+        Assert.Equal("Férié : Fête Nationale", Outlook.poSession.Appointments.Items.Restrict("[Start] = ""14/07/2027""")(0).Subject)
+        Assert.Equal(New String() {"6{F}"}, P.Bodies(6, 6))
+        Assert.True(P.Cell(6).Ferie)
+        Assert.Equal(Action.ACTION_NO_ACTION, P.Cell(6).TypeM)
+        Assert.False(P.Cell(17).Ferie)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PublicHolidaysFollowEasterAndTheCountry()
+        Dim frm As frmMain = P.StartMain()
+        Dim sSeen As New List(Of String)
+        Using New Dialogs(Function(f)
+                              With CType(f, frmFerie)
+                                  For Each iYear As Integer In {2008, 2024, 2025, 2038}
+                                      .nudYear.Value = iYear
+                                      sSeen.Add(Texts(.lvFerie.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Pâques")))
+                                  Next
+                                  .nudYear.Value = 2027
+                                  For Each sCountry As String In {"Québec", "Belgique", "Suisse", "Luxembourg"}
+                                      .cboPays.Text = sCountry
+                                      sSeen.Add(sCountry & ":" & String.Join(",", .lvFerie.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(2).Text)))
+                                  Next
+                                  .cboPays.Text = "France"
+                                  .cboSousPays.SelectedIndex = 1
+                                  sSeen.Add(.lvFerie.Items.Count.ToString)
+                              End With
+                              Return DialogResult.OK
+                          End Function)
+            frm.miFerie.PerformClick()
+        End Using
+        Assert.Equal(New String() {"Pâques|dim.|23 mars", "Pâques|dim.|31 mars", "Pâques|dim.|20 avr.", "Pâques|dim.|25 avr.",
+            "Québec:Jour de l'An 1 janv.,Repos du Nouvel An 4 janv.,Vendredi Saint 26 mars,Pâques 28 mars,Lundi de Pâques 29 mars,Jour Nat. des Patriotes 24 mai,Fête Nat. du Québec 24 juin,Jour du Canada 1 juil.,Fête du travail 6 sept.,Action de Grâces 11 oct.,Jour du Souvenir 11 nov.,Noël 27 déc.,Lendemain de Noël 28 déc.",
+            "Belgique:Jour de l'An 1 janv.,Pâques 28 mars,Lundi de Pâques 29 mars,Fête du travail 1 mai,Ascension 6 mai,Pentecôte 16 mai,Lundi Pentecôte 17 mai,Comm. Flamande 11 juil.,Fête Nationale 21 juil.,Assomption 15 août,Comm. Francoph. 29 sept.,Toussaint 1 nov.,Fête des Morts 2 nov.,Armistice 1918 11 nov.,Comm. Germano. 15 nov.,Noël 25 déc.",
+            "Suisse:Jour de l'An 1 janv.,Berchtoldstag 2 janv.,Épiphanie 6 janv.,Vendredi Saint 26 mars,Pâques 28 mars,Lundi de Pâques 29 mars,Fête du travail 1 mai,Ascension 6 mai,Pentecôte 16 mai,Lundi Pentecôte 17 mai,Journ. du Seigneur 22 mai,Fête de la Confédér. 1 août,Noël 25 déc.,St Étienne 26 déc.",
+            "Luxembourg:Jour de l'An 1 janv.,Carnaval 8 févr.,Pâques 28 mars,Lundi de Pâques 29 mars,Fête du travail 1 mai,Ascension 6 mai,Pentecôte 16 mai,Lundi Pentecôte 17 mai,Anniv. Indépend. 23 juin,Assomption 15 août,Kermesse Lux. 1 sept.,Toussaint 1 nov.,Noël 25 déc.,St Étienne 26 déc.",
+            "13"}, sSeen)
+        frm.Close()
+    End Sub
+
+End Class
