@@ -124,4 +124,128 @@ Public Class ListsTests
         frm.Close()
     End Sub
 
+    <Fact>
+    Public Sub SchoolHolidaysListHideAndGenerateForTheZoneSlot()
+        Dim frm As frmMain = P.StartMain()
+        P.ShowMonth(frm, 2027, 1)
+        P.ShowMonth(frm, 2026, 12)
+        Dim sSeen As New List(Of String)
+        Using New Dialogs(Function(f)
+                              With CType(f, frmVacances)
+                                  sSeen.Add(.cboYear.Text)
+                                  .cboYear.Text = "2026"
+                                  sSeen.Add(String.Join(",", .cboYear.Items.Cast(Of Object)) & "/" & .cboPays.Text & "/" & String.Join(",", .cboZone.Items.Cast(Of Object)) & "/" & .cboZone.Text & "/" & .miHolArea.Text)
+                                  sSeen.Add(String.Join(",", .lvHolidays.Items.Cast(Of ListViewItem).Select(Function(i) Texts(i))))
+                                  For Each item As ListViewItem In .lvHolidays.Items
+                                      item.Checked = item.Text = "Noël"
+                                  Next
+                                  .miShowHide.PerformClick()
+                                  sSeen.Add(.lvHolidays.Items.Count & .miShowHide.Text)
+                                  .miGenerer.PerformClick()
+                              End With
+                              Return DialogResult.OK
+                          End Function)
+            frm.miHolidays.PerformClick()
+        End Using
+        Dim sYear As String = Today.AddMonths(1 - iHolStartMonth).Year.ToString
+        Assert.Equal(New String() {sYear, "2025,2026/France/Zone A,Zone B,Zone C/Zone A/Zone1",
+            "Toussaint|17 Oct 26|1 Nov 26,Noël|19 Déc 26|3 Jan 27,Hiver|13 Fév 27|28 Fév 27,Printemps|10 Avr 27|25 Avr 27,Ascension|6 Mai 27|9 Mai 27,Été|3 Jul 27|31 Aoû 27",
+            "1Montrer"}, sSeen)
+        Assert.Equal(16, Count("[Start] >= ""19/12/2026"" AND [Start] <= ""03/01/2027"" AND [Body] >= ""{V"" AND [Body] < ""{V~"""))
+        Assert.Equal("Vacances scolaires (Noël) [Zone A]", Outlook.poSession.Appointments.Items.Restrict("[Start] = ""25/12/2026""")(0).Subject)
+        Assert.False(P.Cell(18).Vacance)
+        Assert.True(P.Cell(19).Vacance)
+        Assert.False(P.Cell(19).Vacance2)
+        dCurrent = DateSerial(2027, 1, 1)
+        Assert.True(ReadMonthDaysFromAppointmentsFile(2027, 1))
+        Assert.True(P.Cell(3).Vacance)
+        Assert.False(P.Cell(4).Vacance)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SchoolHolidayZoneMenuAssignsSlotsAndAZoneWithoutSlotCannotGenerate()
+        Dim frm As frmMain = P.StartMain()
+        Dim sSeen As New List(Of String)
+        Using d As New Dialogs(Function(f)
+                                   With CType(f, frmVacances)
+                                       .cboYear.Text = "2026"
+                                       .cboZone.Text = "Zone C"
+                                       sSeen.Add(.miHolArea.Text)
+                                       .miHolArea3.PerformClick()
+                                       sSeen.Add(.miHolArea.Text & " " & .miHolArea1.Text & " " & .miHolArea3.Text)
+                                       .miGenerer.PerformClick()
+                                       .miHolArea1.PerformClick()
+                                       sSeen.Add(.miHolArea.Text & " " & .miHolArea1.Text & " " & .miHolArea3.Text)
+                                   End With
+                                   Return DialogResult.OK
+                               End Function)
+            frm.miHolidays.PerformClick()
+            Assert.Equal("N° de zone indéfini|Vous devez d'abord définir" & vbLf & "le n° de zone (1, 2, 3)" & vbLf & "pour 'Zone C'", d.Seen(1).Replace(vbCrLf, vbLf))
+        End Using
+        Assert.Equal(New String() {"Zone3", "Zone? 1=Zone A 3=", "Zone1 1=Zone C 3="}, sSeen)
+        Assert.Empty(Outlook.poSession.Appointments.Items.Restrict("[Body] >= ""{"""))
+        Assert.Equal("Zone C", sHolArea)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SchoolHolidayFileErrorsAreShown()
+        Dim frm As frmMain = P.StartMain()
+        Dim sGood As String = File.ReadAllText(sAppPath & "Vacances.Default.ini")
+        sVacancesIniFile = P.DataFile("Vacances.ini")
+        For Each sCase As String() In {New String() {"Format=1", "Format=2", "Vacances scolaires|Mauvais format"},
+                                       New String() {"Noël=20/12/2025", "Noël=32/12/2025", "Vacances scolaires|Date erronée ou manquante"}}
+            File.WriteAllText(sVacancesIniFile, sGood.Replace(sCase(0), sCase(1)))
+            Using d As New Dialogs()
+                frm.miHolidays.PerformClick()
+                Assert.Contains(d.Seen, Function(sDialog) sDialog.StartsWith(sCase(2)))
+                Assert.Contains(d.Seen, Function(sDialog) sDialog.Contains("Vacances.ini erroné."))
+            End Using
+        Next
+        Assert.Contains("Vacances.ini erroné.", File.ReadAllText(P.DataFile("GarroNo.log")))
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DownloadReplacesTheFileFromTheServerOrLogsTheError()
+        Dim frm As frmMain = P.StartMain()
+        Dim sDefault As String = sAppPath & "Vacances.Default.ini"
+        Dim sSaved As String = File.ReadAllText(sDefault)
+        Dim listener As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim server As New Threading.Thread(Sub()
+                                               Try
+                                                   HolidayServer.Serve(listener, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../stubs/HolidayServer/www"))
+                                               Catch ex As Exception
+                                               End Try
+                                           End Sub)
+        server.IsBackground = True
+        server.Start()
+        Dim savedProxy As IWebProxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/")
+        Try
+            Using d As New Dialogs(Function(f)
+                                       With CType(f, frmVacances)
+                                           .miDownload.PerformClick()
+                                           listener.Stop()
+                                           .miDownload.PerformClick()
+                                       End With
+                                       Return DialogResult.OK
+                                   End Function)
+                frm.miHolidays.PerformClick()
+                Assert.Equal("Vacances Scolaires|Version du fichier = 2026.2", d.Seen(1))
+                Assert.StartsWith("GarroNo|Erreur de lecture du fichier http://holidays.example/Download/Vacances.Default.ini (GETRESPONSE : 24)", d.Seen(2))
+            End Using
+            Assert.Contains("Version=2026.2", File.ReadAllText(sDefault))
+            Assert.Contains("Version=2026.1", File.ReadAllText(sDefault & ".bak"))
+            Assert.Contains("(GETRESPONSE : 24)", File.ReadAllText(P.DataFile("GarroNo.log")))
+        Finally
+            WebRequest.DefaultWebProxy = savedProxy
+            File.WriteAllText(sDefault, sSaved)
+            File.Delete(sDefault & ".bak")
+        End Try
+        frm.Close()
+    End Sub
+
 End Class

@@ -1,0 +1,66 @@
+Imports P = GarroNo.Tests.ProgramFixture
+
+''' <summary>The settings file, the month file and the time rules the screens rest on.</summary>
+<Collection("Program")>
+Public Class RulesTests
+
+    <Fact>
+    Public Sub SettingsFileReadsBackWhatIsWrittenAndNamesEachError()
+        Dim frm As frmMain = P.StartMain()
+        Dim sFile As String = P.DataFile("Test.ini")
+        sActionLabel(Action.ACTION_CONGE) = "Congés, payés"
+        WriteConfigAll(sFile)
+        sActionLabel(Action.ACTION_CONGE) = ""
+        Assert.Equal(0, ReadConfigPart(sFile, iLoadConfig.LOAD_CONFIG_ALL))
+        Assert.Equal("Congés, payés", sActionLabel(Action.ACTION_CONGE))
+        Dim sGood As String = File.ReadAllText(sFile)
+        For Each sCase As String() In {New String() {"Format=9", "Format=3", "2"},
+                                       New String() {"Version=2.0.0.0", "Version=1.9", "3"},
+                                       New String() {"TypesSequence=+CRE", "TypesSequence=+CR?", "7"},
+                                       New String() {"TypesSequence=+CRE", "TypesSequence=+CRV", "8"},
+                                       New String() {"HolArea=", "HolZone=", "10"},
+                                       New String() {"[Types]", ";[Types]", "20"},
+                                       New String() {"AccFont=Tahoma,8,2", "AccFont=Tahoma", "29"}}
+            File.WriteAllText(sFile, sGood.Replace(sCase(0), sCase(1)))
+            Assert.Equal(sCase(1) & "=" & sCase(2), sCase(1) & "=" & ReadConfigPart(sFile, iLoadConfig.LOAD_CONFIG_ALL))
+        Next
+        Assert.Equal(26, ReadConfigPart(sFile & ".none", iLoadConfig.LOAD_CONFIG_ALL))
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub MonthFileKeepsEachHalfAndMarkAndAPublicHolidayClearsLeaveOnly()
+        Dim frm As frmMain = P.StartMain()
+        P.ShowMonth(frm, 2027, 3)
+        With P.Cell(3)
+            .TypeM = Action.ACTION_CONGE : .ReportM = "-"c
+            .TypeA = Action.ACTION_RTT_SALARIE : .ReportA = "+"c
+            .Vacance3 = True
+        End With
+        P.Cell(4).Ferie = True
+        P.Cell(5).Vacance = True : P.Cell(5).Vacance2 = True
+        P.Cell(6).TypeM = Action.ACTION_REPOS_HEBDOMADAIRE
+        WriteAppointmentsFileFromMonthDays(2027, 3)
+        Assert.Equal(2 + 12 * 96, New FileInfo(GetAppointmentsFileName(2027)).Length)
+        P.ShowMonth(frm, 2027, 4)
+        P.ShowMonth(frm, 2027, 3)
+        Dim Marks As Func(Of Integer, String) = Function(i) String.Join(",", P.Cell(i).TypeM, P.Cell(i).ReportM, P.Cell(i).TypeA, P.Cell(i).ReportA, P.Cell(i).Ferie, P.Cell(i).Vacance, P.Cell(i).Vacance2, P.Cell(i).Vacance3)
+        Assert.Equal("ACTION_CONGE,-,ACTION_RTT_SALARIE,+,False,False,False,True", Marks(3))
+        Assert.Equal("ACTION_NO_ACTION, ,ACTION_NO_ACTION, ,True,False,False,False", Marks(4).Replace(ChrW(160), " "))
+        Assert.Equal("ACTION_NO_ACTION, ,ACTION_NO_ACTION, ,False,True,True,False", Marks(5).Replace(ChrW(160), " "))
+        SetAppointmentValueAsFerie(2027, 3, 3, True)
+        SetAppointmentValueAsFerie(2027, 3, 6, True)
+        P.ShowMonth(frm, 2027, 4)
+        P.ShowMonth(frm, 2027, 3)
+        Assert.Equal("ACTION_NO_ACTION, ,ACTION_NO_ACTION, ,True,False,False,True", Marks(3).Replace(ChrW(160), " "))
+        Assert.Equal("ACTION_REPOS_HEBDOMADAIRE, ,ACTION_NO_ACTION, ,True,False,False,False", Marks(6).Replace(ChrW(160), " "))
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AfternoonTimeIsReadFromHoursAndMinutes()
+        Assert.Equal(New String() {"08:30", "12:05", "00:45", "00:00"},
+                     {"8h30", "12:05:40", ":45", "25:70"}.Select(Function(s) HHmm2Time(s).ToString("HH:mm")).ToArray)
+    End Sub
+
+End Class
