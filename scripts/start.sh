@@ -5,8 +5,8 @@
 set -eu
 cd "$(dirname "$0")/.."
 bash scripts/setup.sh
-dotnet build src/GarroNo.vbproj -nologo -v q
-dotnet build stubs/HolidayServer/HolidayServer.vbproj -nologo -v q
+dotnet build src/GarroNo.vbproj -nologo -v q -clp:ErrorsOnly
+dotnet build stubs/HolidayServer/HolidayServer.vbproj -nologo -v q -clp:ErrorsOnly
 export LANG=fr_FR.UTF-8 MONO_IOMAP=all
 . scripts/xvfb.sh
 trap 'kill $XVFB_PIDS 2>/dev/null' EXIT

@@ -4,7 +4,7 @@
 set -eu
 cd "$(dirname "$0")/.."
 bash scripts/setup.sh
-dotnet build tests/GarroNo.Tests.vbproj -nologo -v q
+dotnet build tests/GarroNo.Tests.vbproj -nologo -v q -clp:ErrorsOnly
 export LANG=fr_FR.UTF-8 MONO_IOMAP=all
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 . scripts/xvfb.sh
