@@ -112,7 +112,7 @@ Public Class frmCumuls
     ''' otherwise that part is left out. Ex: Congés-%A[.Détails] gives Congés-2026.csv and
     ''' Congés-2026.Détails.csv.
     ''' </summary>
-    Friend Function ExportFileName(ByVal bDetails As Boolean) As String
+    Private Function ExportFileName(ByVal bDetails As Boolean) As String
         Dim sName As String = sExportFile.Replace("%A", nudYear.Value.ToString)
         Dim iLeft As Integer = sName.IndexOf("[")
         Dim iRight As Integer = sName.IndexOf("]")

@@ -82,7 +82,7 @@ Public Class ListsTests
                           End Function)
             frm.miFerie.PerformClick()
         End Using
-        Assert.Equal(New String() {"15", "Ascension|jeu.|6 mai", "14Montrer", CStr(IIf(Today.Year = 2027, 2027, Today.Year))}, sSeen)
+        Assert.Equal(New String() {"15", "Ascension|jeu.|6 mai", "14Montrer", Today.Year.ToString}, sSeen)
         Assert.Equal(14, Count("[Start] >= ""01/01/2027"" AND [Start] <= ""31/12/2027"" AND [Body] = ""{F}"""))
         Assert.Equal("Férié : Fête Nationale", Outlook.poSession.Appointments.Items.Restrict("[Start] = ""14/07/2027""")(0).Subject)
         Assert.Equal(New String() {"6{F}"}, P.Bodies(6, 6))
@@ -132,7 +132,6 @@ Public Class ListsTests
         Dim sSeen As New List(Of String)
         Using New Dialogs(Function(f)
                               With CType(f, frmVacances)
-                                  sSeen.Add(.cboYear.Text)
                                   .cboYear.Text = "2026"
                                   sSeen.Add(String.Join(",", .cboYear.Items.Cast(Of Object)) & "/" & .cboPays.Text & "/" & String.Join(",", .cboZone.Items.Cast(Of Object)) & "/" & .cboZone.Text & "/" & .miHolArea.Text)
                                   sSeen.Add(String.Join(",", .lvHolidays.Items.Cast(Of ListViewItem).Select(Function(i) Texts(i))))
@@ -147,8 +146,7 @@ Public Class ListsTests
                           End Function)
             frm.miHolidays.PerformClick()
         End Using
-        Dim sYear As String = Today.AddMonths(1 - iHolStartMonth).Year.ToString
-        Assert.Equal(New String() {sYear, "2025,2026/France/Zone A,Zone B,Zone C/Zone A/Zone1",
+        Assert.Equal(New String() {"2025,2026/France/Zone A,Zone B,Zone C/Zone A/Zone1",
             "Toussaint|17 Oct 26|1 Nov 26,Noël|19 Déc 26|3 Jan 27,Hiver|13 Fév 27|28 Fév 27,Printemps|10 Avr 27|25 Avr 27,Ascension|6 Mai 27|9 Mai 27,Été|3 Jul 27|31 Aoû 27",
             "1Montrer"}, sSeen)
         Assert.Equal(16, Count("[Start] >= ""19/12/2026"" AND [Start] <= ""03/01/2027"" AND [Body] >= ""{V"" AND [Body] < ""{V~"""))
@@ -169,6 +167,7 @@ Public Class ListsTests
         Dim sSeen As New List(Of String)
         Using d As New Dialogs(Function(f)
                                    With CType(f, frmVacances)
+                                       sSeen.Add(.cboYear.Text)
                                        .cboYear.Text = "2026"
                                        .cboZone.Text = "Zone C"
                                        sSeen.Add(.miHolArea.Text)
@@ -183,7 +182,8 @@ Public Class ListsTests
             frm.miHolidays.PerformClick()
             Assert.Equal("N° de zone indéfini|Vous devez d'abord définir" & vbLf & "le n° de zone (1, 2, 3)" & vbLf & "pour 'Zone C'", d.Seen(1).Replace(vbCrLf, vbLf))
         End Using
-        Assert.Equal(New String() {"Zone3", "Zone? 1=Zone A 3=", "Zone1 1=Zone C 3="}, sSeen)
+        ' The school year shown first is the current one, named by the year it starts in.
+        Assert.Equal(New String() {Today.AddMonths(1 - iHolStartMonth).Year.ToString, "Zone3", "Zone? 1=Zone A 3=", "Zone1 1=Zone C 3="}, sSeen)
         Assert.Empty(Outlook.poSession.Appointments.Items.Restrict("[Body] >= ""{"""))
         Assert.Equal("Zone C", sHolArea)
         frm.Close()
