@@ -76,30 +76,17 @@ Public Class HelpMenuTests
         Dim frm As frmMain = P.StartMain()
         File.Delete(Opened)
         frm.miHelp.PerformClick()
-        Using New Dialogs(Function(f)
-                              CType(f, frmParams).miHelp.PerformClick()
-                              Return DialogResult.OK
-                          End Function)
-            frm.miParams.PerformClick()
-        End Using
-        Using New Dialogs(Function(f)
-                              CType(f, frmTypes).miHelp.PerformClick()
-                              Return DialogResult.OK
-                          End Function)
-            frm.miTypes.PerformClick()
-        End Using
-        Using New Dialogs(Function(f)
-                              CType(f, frmFerie).mnuHelp.PerformClick()
-                              Return DialogResult.OK
-                          End Function)
-            frm.miFerie.PerformClick()
-        End Using
-        Using New Dialogs(Function(f)
-                              CType(f, frmVacances).miHelp.PerformClick()
-                              Return DialogResult.OK
-                          End Function)
-            frm.miHolidays.PerformClick()
-        End Using
+        Dim Screens As New Dictionary(Of MenuItem, Func(Of Form, MenuItem)) From {
+            {frm.miParams, Function(f) CType(f, frmParams).miHelp}, {frm.miTypes, Function(f) CType(f, frmTypes).miHelp},
+            {frm.miFerie, Function(f) CType(f, frmFerie).mnuHelp}, {frm.miHolidays, Function(f) CType(f, frmVacances).miHelp}}
+        For Each Screen As KeyValuePair(Of MenuItem, Func(Of Form, MenuItem)) In Screens
+            Using New Dialogs(Function(f)
+                                  Screen.Value(f).PerformClick()
+                                  Return DialogResult.OK
+                              End Function)
+                Screen.Key.PerformClick()
+            End Using
+        Next
         Dim sOpened() As String = OpenedLines()
         Assert.Equal(New String() {"Help.html", "Help\HelpMenuOptionsTypes.html#MenuOptionsParametres", "Help\HelpMenuOptionsTypes.html#MenuOptionsTypes",
                                    "Help\HelpMenuJfVac.html#MenuJoursFeries", "Help/HelpMenuJfVac.html#MenuVacances"},
