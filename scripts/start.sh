@@ -18,6 +18,6 @@ fi
 port=${HOLIDAY_SERVER_PORT:-8737}
 mono stubs/HolidayServer/bin/HolidayServer.exe "$port" stubs/HolidayServer/www &
 XVFB_PIDS="$XVFB_PIDS $!"
-export http_proxy=http://127.0.0.1:$port PATH="$PWD/stubs/bin:$PATH"
+export http_proxy=http://127.0.0.1:$port PATH="$PWD/stubs/programs:$PATH"
 cd src/bin
 mono GarroNo.exe
