@@ -22,14 +22,15 @@ Public Class ProgramFixture
     End Sub
 
     ''' <summary>
-    ''' frmMain shown (its Load runs) on a new data folder, holding sIni as GarroNo.ini if given, or
-    ''' on the folder of the previous start.
+    ''' frmMain shown (its Load runs) on a new data folder and calendar, holding sIni as GarroNo.ini
+    ''' if given, or on the folder and calendar of the previous start.
     ''' </summary>
     Public Shared Function StartMain(Optional ByVal sIni As String = Nothing, Optional ByVal bSameFolder As Boolean = False) As frmMain
         Static sDir As String
         If Not bSameFolder Then sDir = Path.Combine(Path.GetTempPath(), "GarroNo.Tests", Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(sDir)
         File.WriteAllText(LinkFile, "1#""" & sDir & """")
+        Environment.SetEnvironmentVariable("POCKETOUTLOOK_CALENDAR", Path.Combine(sDir, "Calendar.xml"))
         If sIni IsNot Nothing Then File.WriteAllText(Path.Combine(sDir, "GarroNo.ini"), sIni)
         ' Module settings that Load builds on, as at a first start.
         sConfigIniFile = "GarroNo.ini"

@@ -148,14 +148,27 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub RefreshPictureReadsTheMonthFromTheCalendar()
+    Public Sub RefreshPictureReadsTheMonthFromTheCalendarAfterARestart()
         Dim frm As frmMain = P.StartMain()
         P.ShowMonth(frm, 2027, 3)
-        Outlook.Create1Appt(DateSerial(2027, 3, 5), Action.ACTION_MALADIE, "A"c, ChrW(160), "", "")
-        Assert.Equal(Action.ACTION_NO_ACTION, P.Cell(5).TypeA)
+        P.Morning(4)
+        P.Afternoon(5)
+        P.Tap(10, 26, 6)
+        Outlook.Create1Appt(DateSerial(2027, 3, 8), Action.ACTION_MALADIE, "A"c, ChrW(160), "", "")
+        frm.miQuit.PerformClick()
+        frm = P.StartMain(bSameFolder:=True)
+        P.ShowMonth(frm, 2027, 3)
+        Assert.Equal(Action.ACTION_NO_ACTION, P.Cell(8).TypeA)
         P.Raise(frm.picRefresh, "OnClick", EventArgs.Empty)
-        Assert.Equal(Action.ACTION_MALADIE, P.Cell(5).TypeA)
-        Assert.Equal(Action.ACTION_NO_ACTION, P.Cell(5).TypeM)
+        Assert.Equal(Action.ACTION_MALADIE, P.Cell(8).TypeA)
+        Assert.Equal(Action.ACTION_NO_ACTION, P.Cell(8).TypeM)
+        Assert.Equal(Action.ACTION_CONGE, P.Cell(5).TypeA)
+        Assert.True(P.Cell(10).Ferie)
+        ' RV2027.dat, rewritten by the refresh, still holds the marks.
+        P.ShowMonth(frm, 2027, 4)
+        P.ShowMonth(frm, 2027, 3)
+        Assert.Equal(Action.ACTION_CONGE, P.Cell(4).TypeM)
+        Assert.True(P.Cell(10).Ferie)
         frm.Close()
     End Sub
 

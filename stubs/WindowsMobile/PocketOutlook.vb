@@ -1,5 +1,7 @@
 ' Stand-in for InTheHand.WindowsMobile.PocketOutlook (the device calendar), which cannot be had
-' here: only the members GarroNo calls. Appointments live in memory, per session, for the run.
+' here: only the members GarroNo calls. Appointments last across runs: a session reads them from
+' the calendar file (POCKETOUTLOOK_CALENDAR, else PocketOutlook/Calendar.xml in the user's
+' application data folder), and each Update and Delete writes them all back.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 
@@ -24,6 +26,10 @@ Namespace InTheHand.WindowsMobile.PocketOutlook
 
         Public ReadOnly Appointments As New AppointmentFolder
 
+        Public Sub New()
+            Appointments.Items.Load()
+        End Sub
+
         Public ReadOnly Property Version() As Version
             Get
                 Return GetType(OutlookSession).Assembly.GetName().Version
@@ -44,6 +50,33 @@ Namespace InTheHand.WindowsMobile.PocketOutlook
 
     Public Class AppointmentCollection
         Friend ReadOnly Stored As New List(Of Appointment)
+
+        Private Shared Function FileName() As String
+            FileName = Environment.GetEnvironmentVariable("POCKETOUTLOOK_CALENDAR")
+            If String.IsNullOrEmpty(FileName) Then FileName = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "PocketOutlook", "Calendar.xml")
+        End Function
+
+        Friend Sub Load()
+            If Not File.Exists(FileName()) Then Return
+            For Each x As XElement In XElement.Load(FileName()).<Appointment>
+                Stored.Add(New Appointment(Me) With {.Body = x.@Body, .Subject = x.@Subject, .Categories = x.@Categories,
+                    .Sensitivity = CInt(x.@Sensitivity), .BusyStatus = CInt(x.@BusyStatus),
+                    .Start = CType(x.Attribute("Start"), Date), .End = CType(x.Attribute("End"), Date),
+                    .AllDayEvent = CType(x.Attribute("AllDayEvent"), Boolean), .ReminderDialog = CType(x.Attribute("ReminderDialog"), Boolean),
+                    .ReminderSet = CType(x.Attribute("ReminderSet"), Boolean)})
+            Next
+        End Sub
+
+        Friend Sub Save()
+            Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(FileName())))
+            Dim xml As XElement = <Appointments>
+                                      <%= From a In Stored Select <Appointment Body=<%= a.Body %> Subject=<%= a.Subject %> Categories=<%= a.Categories %>
+                                                                     Sensitivity=<%= CInt(a.Sensitivity) %> BusyStatus=<%= CInt(a.BusyStatus) %>
+                                                                     Start=<%= a.Start %> End=<%= a.End %> AllDayEvent=<%= a.AllDayEvent %>
+                                                                     ReminderDialog=<%= a.ReminderDialog %> ReminderSet=<%= a.ReminderSet %>/> %>
+                                  </Appointments>
+            xml.Save(FileName())
+        End Sub
 
         Public Function AddNew() As Appointment
             Return New Appointment(Me)
@@ -107,10 +140,12 @@ Namespace InTheHand.WindowsMobile.PocketOutlook
         ''' <summary>Stores a new appointment; a stored one keeps its place.</summary>
         Public Sub Update()
             If Not owner.Stored.Contains(Me) Then owner.Stored.Add(Me)
+            owner.Save()
         End Sub
 
         Public Sub Delete()
             owner.Stored.Remove(Me)
+            owner.Save()
         End Sub
 
         Public Sub ShowDialog()
