@@ -318,7 +318,7 @@ Public Class frmTypes
         End With
     End Function
     '------------------------------------------------------
-    Private Sub pnlBack_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlBack.Click
+    Private Sub pnlBack_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlBack.Click, lblBack.Click
         ' The back colour goes to the letter when a foreground is shown, and to the frame
         ' otherwise.
         If bColorFVisible Then
@@ -330,7 +330,7 @@ Public Class frmTypes
         cboAction.Focus()
     End Sub
     '------------------------------------------------------
-    Private Sub pnlFront_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlFore.Click
+    Private Sub pnlFront_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlFore.Click, lblFore.Click
         lblDay.ForeColor = SetColor(lblFore)
         cColorF(modAction.eCurrentActionType) = lblFore.BackColor
         cboAction.Focus()

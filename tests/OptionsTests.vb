@@ -99,12 +99,17 @@ Public Class OptionsTests
                                   P.Raise(.chkDeduction, "OnClick", EventArgs.Empty)
                                   P.Raise(.chkDeduction, "OnLostFocus", EventArgs.Empty)
                                   P.Raise(.chkBalances, "OnClick", EventArgs.Empty)
-                                  P.Raise(.pnlBack, "OnClick", EventArgs.Empty)
+                                  P.Raise(.lblBack, "OnClick", EventArgs.Empty)
+                                  P.Raise(.lblFore, "OnClick", EventArgs.Empty)
                               End With
                               Return DialogResult.OK
                           End Function,
                           Function(f)
                               CType(f.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), ColorDialog).Color = Color.Orange
+                              Return DialogResult.OK
+                          End Function,
+                          Function(f)
+                              CType(f.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), ColorDialog).Color = Color.Blue
                               Return DialogResult.OK
                           End Function)
             frm.miTypes.PerformClick()
@@ -115,13 +120,15 @@ Public Class OptionsTests
                      New Object() {sActionLabel(a), sActionCat(a), sApptLabel(a), sActionHeader(a), cAction1Letter(a), sAction2Letters(a),
                                    iActionSensitivity(a), iActionBusyStatus(a), iActionPeriodStartMonth(a), bActionPostpone(a), bActionAsWorked(a), bActionDeduction(a), bActionBalances(a)})
         Assert.Equal(Color.Orange.ToArgb, cColorB(a).ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, cColorF(a).ToArgb)
         Assert.Equal("J: Ancienneté 2", frm.cboAction.Text)
         P.Morning(4)
         P.Afternoon(4)
         Assert.Equal(Color.Orange.ToArgb, P.Cell(4).Controls(0).BackColor.ToArgb)
+        Assert.Equal(Color.Blue.ToArgb, P.Cell(4).Controls(0).ForeColor.ToArgb)
         Assert.Contains("Jn", P.Cell(4).Controls(0).Text)
         frm.miOptionsSave.PerformClick()
-        Assert.Contains("A=FFFFA500,FF000000,2,1,1,0,1,0,3,1,""Ancienneté 2"",""Congés A"",J,Jn,""Anc"",""Congé A""", File.ReadAllLines(P.DataFile("GarroNo.ini")))
+        Assert.Contains("A=FFFFA500,FF0000FF,2,1,1,0,1,0,3,1,""Ancienneté 2"",""Congés A"",J,Jn,""Anc"",""Congé A""", File.ReadAllLines(P.DataFile("GarroNo.ini")))
         frm.Close()
     End Sub
 
