@@ -389,22 +389,20 @@ Module modData
                                             Select Case sInputLineParts(0).ToUpper
                                                 Case ("Format").ToUpper
                                                     sIniFileFormat = sInputLineParts(1).Trim()
-                                                    ' Only format 9 passes without further work. Formats
-                                                    ' 4 to 8 set the upgrade flags; anything else stops
+                                                    ' Formats 4 to 9 set the upgrade flags, which format 9
+                                                    ' leaves all False; anything else stops
                                                     ' the read with ERROR_BAD_FORMAT1. The range test
                                                     ' and the flag tests compare text, not numbers, so
                                                     ' "10" sorts before "4" and is rejected.
                                                     Select Case sIniFileFormat
-                                                        Case EXPECTED_INI_FILE_FORMAT
-                                                            '. No error
                                                         Case "4" To "9"
                                                             ' Each flag means "file format at or below N", so
                                                             ' the flags add up. Format=6 sets bFormat_6,
                                                             ' bFormat_7 and bFormat_8 and leaves bFormat_4 and
                                                             ' bFormat_5 False, so every upgrade step for 7 and 8
-                                                            ' applies too. These module-level flags are assigned
-                                                            ' only here, so Format 9 leaves them as an earlier
-                                                            ' call set them.
+                                                            ' applies too. A partial load reads no Format line:
+                                                            ' it keeps the flags of the last full load, which the
+                                                            ' upgrade below clears once GarroNo.ini is in format 9.
                                                             bFormat_4 = sIniFileFormat <= "4"
                                                             bFormat_5 = sIniFileFormat <= "5"
                                                             bFormat_6 = sIniFileFormat <= "6"
@@ -1009,6 +1007,7 @@ Module modData
                         '. Make a copy of the current file
                         MoveFile2Backup(sConfigIniFile, ".v" & sIniFileFormat)
                         WriteConfigAll("")
+                        bFormat_4 = False : bFormat_5 = False : bFormat_6 = False : bFormat_7 = False : bFormat_8 = False
                     End If
                 End If
             Catch Ex As Exception

@@ -29,6 +29,28 @@ Public Class RulesTests
     End Sub
 
     <Fact>
+    Public Sub AnOlderSettingsFileIsUpgradedAndLaterReadsUseTheFormat9Layout()
+        Dim sIni As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "GarroNo.Default.ini"))
+        sIni = Text.RegularExpressions.Regex.Replace(sIni.Replace("Format=9", "Format=8"), "(?m)^(\w=\w+,\w+,\d),\d(?=,)", "$1")
+        Dim frm As frmMain = P.StartMain(sIni)
+        Assert.Equal(sIni, File.ReadAllText(P.DataFile("GarroNo.ini.v8")))
+        Assert.Contains("M=FFFF8080,FF000000,0,0,0,1,0,0,0,0,""Maladie"",""Maladie"",M,Ma,""Maladie"",""Maladie""", File.ReadAllLines(P.DataFile("GarroNo.ini")))
+        Dim sSeen As New List(Of String)
+        Using New Dialogs(Function(f)
+                              CType(f, frmTypes).miDefault.PerformClick()
+                              sSeen.Add(CType(f, frmTypes).cboAction.Items(0))
+                              Return DialogResult.OK
+                          End Function)
+            frm.miTypes.PerformClick()
+        End Using
+        frm.miOptionsDefault.PerformClick()
+        sSeen.Add(frm.cboAction.Items(0))
+        Assert.Equal(New String() {"C: Congés payés", "C: Congés payés"}, sSeen)
+        Assert.Equal(3, iActionBusyStatus(Action.ACTION_MALADIE))
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub MonthFileKeepsEachHalfAndMarkAndAPublicHolidayClearsLeaveOnly()
         Dim frm As frmMain = P.StartMain()
         P.ShowMonth(frm, 2027, 3)
