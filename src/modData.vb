@@ -1019,8 +1019,9 @@ Module modData
     End Function
 
     ''' <summary>
-    ''' Splits on cSeparator. A field that starts with a quote runs to the next quote, separators
-    ''' included, and the separator right after the closing quote is skipped. A quote inside an
+    ''' Splits on cSeparator. A field that starts with a quote runs to the next single quote,
+    ''' separators included, a doubled quote in it reading as one quote, and the separator right
+    ''' after the closing quote is skipped. A quote inside an
     ''' unquoted field is kept as text. After the loop, only an unterminated quoted field, or the
     ''' empty field after a trailing separator, is added. An unquoted last field is therefore not
     ''' returned; WriteConfigAll ends every [Types] line with a quoted field. An empty input returns
@@ -1043,7 +1044,10 @@ Module modData
             [cChar] = sInput.ToCharArray()(iDateInc)
             Select Case [cChar]
                 Case """"c
-                    If bStartQuote Then
+                    If bStartQuote And Mid(sInput, iDateInc + 2, 1) = """" Then
+                        '. A doubled quote in a quoted string is one quote
+                        bAppend = True : iDateInc += 1
+                    ElseIf bStartQuote Then
                         '. We already had one, must be a second
                         bCopy = True : bInQuote = True
                     ElseIf sOutput = "" Then

@@ -8,11 +8,12 @@ Public Class RulesTests
     Public Sub SettingsFileReadsBackWhatIsWrittenAndNamesEachError()
         Dim frm As frmMain = P.StartMain()
         Dim sFile As String = P.DataFile("Test.ini")
-        sActionLabel(Action.ACTION_CONGE) = "Congés, payés"
+        Const c As Integer = Action.ACTION_CONGE
+        sActionLabel(c) = "Congés, ""payés""" : sActionCat(c) = """A"", B" : sActionHeader(c) = "C,""" : sApptLabel(c) = """"
         WriteConfigAll(sFile)
-        sActionLabel(Action.ACTION_CONGE) = ""
+        sActionLabel(c) = "" : sActionCat(c) = "" : sActionHeader(c) = "" : sApptLabel(c) = ""
         Assert.Equal(0, ReadConfigPart(sFile, iLoadConfig.LOAD_CONFIG_ALL))
-        Assert.Equal("Congés, payés", sActionLabel(Action.ACTION_CONGE))
+        Assert.Equal(New String() {"Congés, ""payés""", """A"", B", "C,""", """", "R"}, {sActionLabel(c), sActionCat(c), sActionHeader(c), sApptLabel(c), cAction1Letter(Action.ACTION_RTT_SALARIE)})
         Dim sGood As String = File.ReadAllText(sFile)
         For Each sCase As String() In {New String() {"Format=9", "Format=3", "2"},
                                        New String() {"Version=2.0.0.0", "Version=1.9", "3"},
