@@ -442,8 +442,10 @@ Module Outlook
                 sTo = dTo.ToShortDateString
                 sQuery = "[Start] >= """ & sFrom & """ AND [Start] < """ & sTo & """"
             Case "]"
-                sTo = dTo.ToShortDateString
-                sQuery = "[Start] >= """ & sFrom & """ AND [Start] <= """ & sTo & """"
+                ' The bound is the next day at midnight, so appointments later in the day dTo,
+                ' such as an afternoon, are included.
+                sTo = dTo.AddDays(1).ToShortDateString
+                sQuery = "[Start] >= """ & sFrom & """ AND [Start] < """ & sTo & """"
         End Select
         If sBody.Length > 0 Then
             sQuery += sBody

@@ -117,7 +117,7 @@ Public Class frmFerie
                             .Add(sApptDate & "1102" & Chr(13) & "0" & Chr(13) & "Fête des Morts")
                             gh = cboSousPays.SelectedIndex
                             ' Index 0 ("<Toutes>") adds the holidays of all three communities.
-                            If gh = 0 Or gh = 1 Then .Add(sApptDate & "0929" & Chr(13) & "1" & Chr(13) & "Comm. Francoph.")
+                            If gh = 0 Or gh = 1 Then .Add(sApptDate & "0927" & Chr(13) & "1" & Chr(13) & "Comm. Francoph.")
                             If gh = 0 Or gh = 2 Then .Add(sApptDate & "0711" & Chr(13) & "1" & Chr(13) & "Comm. Flamande")
                             If gh = 0 Or gh = 3 Then .Add(sApptDate & "1115" & Chr(13) & "1" & Chr(13) & "Comm. Germano.")
                             .Add(sApptDate & "0721" & Chr(13) & "1" & Chr(13) & "Fête Nationale")
@@ -142,69 +142,71 @@ Public Class frmFerie
                 Case "Québec"
                     Dim dh As Date
                     Dim sDate, sLabel2 As String
+                    ' The dates are written day first and read as French dates, whatever the
+                    ' device's regional date order.
                     sLabel2 = "Jour de l'An"
                     sDate = CStr("01-01-" & n)
-                    dh = Convert.ToDateTime(sDate)
+                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     gh = dh.DayOfWeek
                     ' DayOfWeek counts Sunday as 0 and Saturday as 6. A Sunday holiday moves 1 day
                     ' and a Saturday holiday moves 2 days, so both land on Monday.
                     a = CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))
-                    .Add(Convert.ToDateTime(sDate).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Repos du Nouvel An"
                     sDate = CStr("02-01-" & n)
                     ' gh is still the weekday of 1 January. If the 1st is Friday or Saturday, the
                     ' 2nd moves 2 days; if Sunday, it moves 1 day to Tuesday, past the Monday
                     ' given to the 1st.
                     a = CInt(IIf(gh = 5, 2, IIf(gh = 6, 2, IIf(gh = 0, 1, 0))))
-                    .Add(Convert.ToDateTime(sDate).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Vendredi Saint"
                     .Add(sdApptDate.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Jour Nat. des Patriotes"
                     sDate = CStr("25-05-" & n)
-                    dh = Convert.ToDateTime(sDate)
+                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     gh = dh.DayOfWeek
                     ' This is the Monday strictly before 25 May. For Wednesday (3), 1-3 = -2 gives
                     ' 23 May. For Monday (1), -6-1 = -7 gives 18 May.
-                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh < 2, -6, 1)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh < 2, -6, 1)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Fête Nat. du Québec"
                     sDate = CStr("24-06-" & n)
-                    dh = Convert.ToDateTime(sDate)
+                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     gh = dh.DayOfWeek
-                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Jour du Canada"
                     sDate = CStr("01-07-" & n)
-                    dh = Convert.ToDateTime(sDate)
+                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     gh = dh.DayOfWeek
-                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Fête du travail"
                     sDate = CStr("01-09-" & n)
-                    dh = Convert.ToDateTime(sDate)
+                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     gh = dh.DayOfWeek
                     ' This is the first Monday of September. Sunday gives +1, Monday gives 0, and
                     ' Tuesday (2) gives 8-2 = 6, which is the 7th.
-                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh < 2, 1, 8)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh < 2, 1, 8)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Action de Grâces"
                     sDate = CStr("01-10-" & n)
-                    dh = Convert.ToDateTime(sDate)
+                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     gh = dh.DayOfWeek
                     ' This is the second Monday of October. Monday gives +7, which is the 8th.
                     ' Tuesday gives 15-2 = 13, which is the 14th.
-                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh < 2, 8, 15)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh < 2, 8, 15)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Jour du Souvenir"
                     sDate = CStr("11-11-" & n)
-                    dh = Convert.ToDateTime(sDate)
+                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     gh = dh.DayOfWeek
                     a = CInt(IIf(gh = 6, 2, IIf(gh = 0, 1, 0)))
-                    .Add(Convert.ToDateTime(sDate).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Noël"
                     sDate = CStr("25-12-" & n)
-                    dh = Convert.ToDateTime(sDate)
+                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     gh = dh.DayOfWeek
-                    .Add(Convert.ToDateTime(sDate).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Lendemain de Noël"
                     sDate = CStr("26-12-" & n)
                     a = CInt(IIf(gh = 5, 2, IIf(gh = 6, 2, IIf(gh = 0, 1, 0))))
-                    .Add(Convert.ToDateTime(sDate).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
             End Select
         End With
         ' Because every entry starts with yyyyMMdd, sorting the strings orders them by date.

@@ -37,8 +37,8 @@ Public Class frmTypes
                 .Add(MonthName(i))
             Next
         End With
-        ' IndexOf gives -1 when the current type is not listed.
-        cboAction.SelectedIndex = Array.IndexOf(eCboActionType, modAction.eCurrentActionType, 0, iCboActionTypeCount)
+        ' IndexOf gives -1 when the current type is not listed, and the first type is then shown.
+        cboAction.SelectedIndex = Math.Max(0, Array.IndexOf(eCboActionType, modAction.eCurrentActionType, 0, iCboActionTypeCount))
         ' The flag is cleared before the layout call below, because that call fills the fields
         ' through cboAction_SelectedIndexChanged.
         binitializing = False
@@ -480,8 +480,11 @@ Public Class frmTypes
                 .Width = 3
                 .Left = pnlForm.Width - .Width
             End With
-            bShowTop = True
-            bShowBottom = False
+            ' The top half comes first; the half that the strip chose stays on later paints.
+            If bShowTop = bShowBottom Then
+                bShowTop = True
+                bShowBottom = False
+            End If
             pnlForm.ContextMenu = cmLandscape
         End If
         AdjustScreenLayout(sender, e)

@@ -248,6 +248,8 @@ Public Class frmVacances
         Dim bFirstHoliday As Boolean = False
         Dim sError As String
         r.Close()
+        ' A reload, after a download, replaces the sections and periods read before.
+        aHolidays.Clear() : iLastHoliday = -1
         ' Folds CRLF, lone CR and lone LF into single CR so one Split works for any file; "a\r\nb"
         ' becomes "a\r\rb" then "a\rb". Leftover empty lines are skipped below.
         sContent = sContent.Replace(vbLf, vbCr).Replace(vbCr & vbCr, vbCr)
@@ -284,6 +286,8 @@ Public Class frmVacances
                     Else
                         e = ErrorCode.ERROR_BAD_SECTION : sError = "Format incorrect"
                         MsgBox(sError & vbCrLf & vbCrLf & "Ligne = " & sValue, MsgBoxStyle.OkOnly, "Vacances scolaires")
+                        ' The previous section is already added, so none is left open.
+                        bFirstHoliday = False : Exit For
                     End If
                 Else
                     Dim sLine() As String = sValue.Split(New Char() {"="})
@@ -316,7 +320,8 @@ Public Class frmVacances
                             ' list rows are matched back by that exact text.
                             lsHoliday = sLine(1).Replace(" ", "").Split(New Char() {","})
                             If lsHoliday.GetUpperBound(0) = 1 Then
-                                If IsDate(lsHoliday(0)) And IsDate(lsHoliday(1)) Then
+                                ' The dates are French, day first, whatever the device's date order.
+                                If Date.TryParse(lsHoliday(0), FrenchCultureInfo, Globalization.DateTimeStyles.None, Nothing) And Date.TryParse(lsHoliday(1), FrenchCultureInfo, Globalization.DateTimeStyles.None, Nothing) Then
                                     ldStart = lsHoliday(0).Split(New Char() {"/"}) : ldEnd = lsHoliday(1).Split(New Char() {"/"})
                                     If ldStart.GetUpperBound(0) = 2 And ldEnd.GetUpperBound(0) = 2 Then
                                         dStart(iLastHoliday) = dmy2Date(ldStart(0), ldStart(1), ldStart(2))
@@ -386,8 +391,10 @@ Public Class frmVacances
                 IO.File.Move(LocalFile, sAppPath & "Vacances.Default.ini")
             Catch ex As SystemException
             End Try
-            ' The version is shown only when the reload reports no error.
-            If LoadHolidays() = ErrorCode.ERROR_NONE Then MsgBox("Version du fichier = " & sHolidayVersion, MsgBoxStyle.OkOnly, "Vacances Scolaires")
+            ' Load reads the file again and refills the lists. It clears bInitializing only when
+            ' the reload reports no error, and the version is shown only then.
+            OnLoad(e)
+            If Not bInitializing Then MsgBox("Version du fichier = " & sHolidayVersion, MsgBoxStyle.OkOnly, "Vacances Scolaires")
         Else
             WriteTrace("", False)
             WriteTrace("Erreur de lecture du fichier " & RemoteFile & " (" & sErrorCodes(eRtn) & " : " & eRtn & ")" & vbCrLf & "Merci de me contacter.", True)

@@ -315,7 +315,9 @@ Module modCommon
 
     Private Sub Paste_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        ' Retrieves the text from the clipboard and replaces the current selection with it.
+        ' Retrieves the text from the clipboard and replaces the current selection with it. A
+        ' read-only box is left as it is, as with Cut.
+        If oCurrentTextBox.ReadOnly Then Exit Sub
         With oCurrentTextBox
 
             ' Captured before the edit, because assigning Text below resets the selection.

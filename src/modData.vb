@@ -376,8 +376,9 @@ Module modData
 
                                 'Separate key from values
                                 sInputLineParts = (sInputLine & "=").Split("="c)
-                                sInputLineParts(1) = sInputLine.Substring( _
-                                 sInputLineParts(0).Length + 1)
+                                ' A line without "=" has an empty value.
+                                sInputLineParts(1) = Mid(sInputLine, _
+                                 sInputLineParts(0).Length + 2)
                                 Select Case sSection
                                     ' [SetUp] is parsed only on a full load. Besides Format and
                                     ' Version, it accepts keys that WriteConfigAll writes in
@@ -999,11 +1000,11 @@ Module modData
                     iKey1 = 28
                     cAction1Letter(iKey1) = cEspaceInsecable
                     sAction2Letters(iKey1) = sEspaceInsecable
-                    ' A full load of an older format keeps that file as a copy named after its
-                    ' format, e.g. GarroNo.ini.v6. It then rewrites sConfigIniFile in the
-                    ' current format from the values now in memory. Both the copy and the rewrite
-                    ' always target sConfigIniFile, even when sFileName is the default file.
-                    If iContent = iLoadConfig.LOAD_CONFIG_ALL And Not sIniFileFormat = EXPECTED_INI_FILE_FORMAT Then
+                    ' A full load of an older format without error keeps that file as a copy
+                    ' named after its format, e.g. GarroNo.ini.v6. It then rewrites sConfigIniFile
+                    ' in the current format from the values now in memory. Both the copy and the
+                    ' rewrite always target sConfigIniFile, even when sFileName is the default file.
+                    If iErrorCode = ErrorCode.ERROR_NONE And iContent = iLoadConfig.LOAD_CONFIG_ALL And Not sIniFileFormat = EXPECTED_INI_FILE_FORMAT Then
                         '. Make a copy of the current file
                         MoveFile2Backup(sConfigIniFile, ".v" & sIniFileFormat)
                         WriteConfigAll("")
@@ -1230,7 +1231,7 @@ Module modData
     ''' <summary>
     ''' Inverts iAction2Header for actions 0 to 19 into iHeader2Action, keeping the sign:
     ''' iAction2Header(5) = -3 puts -5 at iHeader2Action(2). An action whose header is 0 sets
-    ''' sInputLineError to "No header".
+    ''' sInputLineError to "No header" and the result to ERROR_NO_HEADER, else the result is 0.
     ''' </summary>
     Function MakeHeader2Action() As Integer
         Dim iHeader, i As Integer
@@ -1248,6 +1249,7 @@ Module modData
                 sInputLineError = "No header"
             End If
         Next i
+        Return iErrorCode
     End Function
     ''' <summary>
     ''' Only a no-break space means a whole day, and only upper-case "M" means morning. Any other

@@ -45,6 +45,8 @@ Module modSystem
         Dim path As String = New String(" ", 256)
         Try
             b = SHGetSpecialFolderPath(0, path, folder, False)
+            ' The path ends at the null that the call writes; the padding after it is dropped.
+            path = path.Split(ChrW(0))(0)
         Catch ex As Exception
             b = False
         End Try
@@ -153,18 +155,19 @@ Module modSystem
             Dim sr As New IO.StreamReader(certStream, System.Text.Encoding.Default)
             nErrorCode = ErrorCode.ERROR_READTOEND
             Dim content As String = sr.ReadToEnd
-            If content Is Nothing Then
+            ' An empty body is an error, and nothing is written.
+            If content = "" Then
                 nErrorCode = ErrorCode.ERROR_EMPTY_FILE
             Else
                 nErrorCode = ErrorCode.ERROR_STREAMWRITER
                 ' An existing file is overwritten, and WriteLine adds a line terminator after the
-                ' content.
-                Dim sw As New IO.StreamWriter(localFile, False, System.Text.Encoding.Default)
-                sw.WriteLine(content)
-                sw.Close()
+                ' content. The file is closed even when the write fails.
+                Using sw As New IO.StreamWriter(localFile, False, System.Text.Encoding.Default)
+                    sw.WriteLine(content)
+                End Using
+                nErrorCode = ErrorCode.ERROR_NONE
             End If
             sr.Close()
-            nErrorCode = ErrorCode.ERROR_NONE
         Catch ex As Exception
         Finally
             ' Each close has its own Try because the stream or the response is unassigned when an

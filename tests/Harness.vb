@@ -47,6 +47,17 @@ Public Class ProgramFixture
         Return sMyDocsPath.Replace("\", "/") & sName
     End Function
 
+    ''' <summary>
+    ''' Sets a current culture whose short dates are month first, as on a device set that way, and
+    ''' returns the one it replaces.
+    ''' </summary>
+    Public Shared Function SetMonthFirstCulture() As Globalization.CultureInfo
+        SetMonthFirstCulture = Threading.Thread.CurrentThread.CurrentCulture
+        Dim ci As Globalization.CultureInfo = CType(SetMonthFirstCulture.Clone(), Globalization.CultureInfo)
+        ci.DateTimeFormat.ShortDatePattern = "MM/dd/yyyy"
+        Threading.Thread.CurrentThread.CurrentCulture = ci
+    End Function
+
     Public Shared Sub Pump(ByVal iMilliseconds As Integer)
         Dim dEnd As Date = Now.AddMilliseconds(iMilliseconds)
         Do

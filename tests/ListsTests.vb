@@ -103,10 +103,15 @@ Public Class ListsTests
                                       sSeen.Add(Texts(.lvFerie.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Pâques")))
                                   Next
                                   .nudYear.Value = 2027
-                                  For Each sCountry As String In {"Québec", "Belgique", "Suisse", "Luxembourg"}
-                                      .cboPays.Text = sCountry
-                                      sSeen.Add(sCountry & ":" & String.Join(",", .lvFerie.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(2).Text)))
-                                  Next
+                                  Dim saved As Globalization.CultureInfo = P.SetMonthFirstCulture()
+                                  Try
+                                      For Each sCountry As String In {"Québec", "Belgique", "Suisse", "Luxembourg"}
+                                          .cboPays.Text = sCountry
+                                          sSeen.Add(sCountry & ":" & String.Join(",", .lvFerie.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(2).Text)))
+                                      Next
+                                  Finally
+                                      Threading.Thread.CurrentThread.CurrentCulture = saved
+                                  End Try
                                   .cboPays.Text = "France"
                                   .cboSousPays.SelectedIndex = 1
                                   sSeen.Add(.lvFerie.Items.Count.ToString)
@@ -117,7 +122,7 @@ Public Class ListsTests
         End Using
         Assert.Equal(New String() {"Pâques|dim.|23 mars", "Pâques|dim.|31 mars", "Pâques|dim.|20 avr.", "Pâques|dim.|25 avr.",
             "Québec:Jour de l'An 1 janv.,Repos du Nouvel An 4 janv.,Vendredi Saint 26 mars,Pâques 28 mars,Lundi de Pâques 29 mars,Jour Nat. des Patriotes 24 mai,Fête Nat. du Québec 24 juin,Jour du Canada 1 juil.,Fête du travail 6 sept.,Action de Grâces 11 oct.,Jour du Souvenir 11 nov.,Noël 27 déc.,Lendemain de Noël 28 déc.",
-            "Belgique:Jour de l'An 1 janv.,Pâques 28 mars,Lundi de Pâques 29 mars,Fête du travail 1 mai,Ascension 6 mai,Pentecôte 16 mai,Lundi Pentecôte 17 mai,Comm. Flamande 11 juil.,Fête Nationale 21 juil.,Assomption 15 août,Comm. Francoph. 29 sept.,Toussaint 1 nov.,Fête des Morts 2 nov.,Armistice 1918 11 nov.,Comm. Germano. 15 nov.,Noël 25 déc.",
+            "Belgique:Jour de l'An 1 janv.,Pâques 28 mars,Lundi de Pâques 29 mars,Fête du travail 1 mai,Ascension 6 mai,Pentecôte 16 mai,Lundi Pentecôte 17 mai,Comm. Flamande 11 juil.,Fête Nationale 21 juil.,Assomption 15 août,Comm. Francoph. 27 sept.,Toussaint 1 nov.,Fête des Morts 2 nov.,Armistice 1918 11 nov.,Comm. Germano. 15 nov.,Noël 25 déc.",
             "Suisse:Jour de l'An 1 janv.,Berchtoldstag 2 janv.,Épiphanie 6 janv.,Vendredi Saint 26 mars,Pâques 28 mars,Lundi de Pâques 29 mars,Fête du travail 1 mai,Ascension 6 mai,Pentecôte 16 mai,Lundi Pentecôte 17 mai,Journ. du Seigneur 22 mai,Fête de la Confédér. 1 août,Noël 25 déc.,St Étienne 26 déc.",
             "Luxembourg:Jour de l'An 1 janv.,Carnaval 8 févr.,Pâques 28 mars,Lundi de Pâques 29 mars,Fête du travail 1 mai,Ascension 6 mai,Pentecôte 16 mai,Lundi Pentecôte 17 mai,Anniv. Indépend. 23 juin,Assomption 15 août,Kermesse Lux. 1 sept.,Toussaint 1 nov.,Noël 25 déc.,St Étienne 26 déc.",
             "13"}, sSeen)
@@ -130,7 +135,10 @@ Public Class ListsTests
         P.ShowMonth(frm, 2027, 1)
         P.ShowMonth(frm, 2026, 12)
         Dim sSeen As New List(Of String)
+        ' The file is read on a device whose dates are month first.
+        Dim saved As Globalization.CultureInfo = P.SetMonthFirstCulture()
         Using New Dialogs(Function(f)
+                              Threading.Thread.CurrentThread.CurrentCulture = saved
                               With CType(f, frmVacances)
                                   .cboYear.Text = "2026"
                                   sSeen.Add(String.Join(",", .cboYear.Items.Cast(Of Object)) & "/" & .cboPays.Text & "/" & String.Join(",", .cboZone.Items.Cast(Of Object)) & "/" & .cboZone.Text & "/" & .miHolArea.Text)
@@ -225,9 +233,11 @@ Public Class ListsTests
         Dim savedProxy As IWebProxy = WebRequest.DefaultWebProxy
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/")
         Try
+            Dim sYears As String = ""
             Using d As New Dialogs(Function(f)
                                        With CType(f, frmVacances)
                                            .miDownload.PerformClick()
+                                           sYears = String.Join(",", .cboYear.Items.Cast(Of Object))
                                            listener.Stop()
                                            .miDownload.PerformClick()
                                        End With
@@ -237,6 +247,7 @@ Public Class ListsTests
                 Assert.Equal("Vacances Scolaires|Version du fichier = 2026.2", d.Seen(1))
                 Assert.StartsWith("GarroNo|Erreur de lecture du fichier http://holidays.example/Download/Vacances.Default.ini (GETRESPONSE : 24)", d.Seen(2))
             End Using
+            Assert.Equal("2025,2026,2027", sYears)
             Assert.Contains("Version=2026.2", File.ReadAllText(sDefault))
             Assert.Contains("Version=2026.1", File.ReadAllText(sDefault & ".bak"))
             Assert.Contains("(GETRESPONSE : 24)", File.ReadAllText(P.DataFile("GarroNo.log")))

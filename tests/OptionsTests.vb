@@ -176,12 +176,15 @@ Public Class OptionsTests
                                   .miScroll.PerformClick()
                                   bShown.Add(.txtLabel.Visible)
                                   bShown.Add(.chkActionUsed.Visible)
+                                  .Refresh()
+                                  bShown.Add(.txtLabel.Visible)
+                                  bShown.Add(.chkActionUsed.Visible)
                               End With
                               Return DialogResult.OK
                           End Function)
             frm.miTypes.PerformClick()
         End Using
-        Assert.Equal(New Boolean() {True, False, False, True}, bShown)
+        Assert.Equal(New Boolean() {True, False, False, True, False, True}, bShown)
         frm.Close()
     End Sub
 

@@ -21,11 +21,16 @@ Public Class RulesTests
                                        New String() {"TypesSequence=+CRE", "TypesSequence=+CRV", "8"},
                                        New String() {"HolArea=", "HolZone=", "10"},
                                        New String() {"[Types]", ";[Types]", "20"},
-                                       New String() {"AccFont=Tahoma,8,2", "AccFont=Tahoma", "29"}}
+                                       New String() {"AccFont=Tahoma,8,2", "AccFont=Tahoma", "29"},
+                                       New String() {"[Params]", "[Params]" & vbCrLf & "   ", "0"}}
             File.WriteAllText(sFile, sGood.Replace(sCase(0), sCase(1)))
             Assert.Equal(sCase(1) & "=" & sCase(2), sCase(1) & "=" & ReadConfigPart(sFile, iLoadConfig.LOAD_CONFIG_ALL))
         Next
         Assert.Equal(26, ReadConfigPart(sFile & ".none", iLoadConfig.LOAD_CONFIG_ALL))
+        ' A letter given twice leaves another type without a place, as on a first start.
+        iAction2Header(Action.ACTION_RTT_ENTREPRISE) = 0
+        File.WriteAllText(sFile, sGood.Replace("TypesSequence=+CRE", "TypesSequence=+CRC"))
+        Assert.Equal(ErrorCode.ERROR_NO_HEADER, CType(ReadConfigPart(sFile, iLoadConfig.LOAD_CONFIG_ALL), ErrorCode))
         frm.Close()
     End Sub
 
@@ -33,6 +38,13 @@ Public Class RulesTests
     Public Sub AnOlderSettingsFileIsUpgradedAndLaterReadsUseTheFormat9Layout()
         Dim sIni As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "GarroNo.Default.ini"))
         sIni = Text.RegularExpressions.Regex.Replace(sIni.Replace("Format=9", "Format=8"), "(?m)^(\w=\w+,\w+,\d),\d(?=,)", "$1")
+        ' A file in error is left as it is, and the defaults are loaded.
+        Dim sBad As String = sIni.Replace("TypesSequence=+CRE", "TypesSequence=+CR?")
+        Using New Dialogs()
+            P.StartMain(sBad).Close()
+        End Using
+        Assert.False(File.Exists(P.DataFile("GarroNo.ini.v8")))
+        Assert.Equal(sBad, File.ReadAllText(P.DataFile("GarroNo.ini.bak")))
         Dim frm As frmMain = P.StartMain(sIni)
         Assert.Equal(sIni, File.ReadAllText(P.DataFile("GarroNo.ini.v8")))
         Assert.Contains("M=FFFF8080,FF000000,0,0,0,1,0,0,0,0,""Maladie"",""Maladie"",M,Ma,""Maladie"",""Maladie""", File.ReadAllLines(P.DataFile("GarroNo.ini")))
