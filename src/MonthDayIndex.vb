@@ -100,7 +100,7 @@ Public Class MonthDayIndex
         End Set
     End Property
 
-    Private mReportM As Char = Chr(160)
+    Private mReportM As Char = cKeyACTION_PERIOD_SAME
     Friend Property ReportM() As Char
         Get
             Return mReportM
@@ -110,7 +110,7 @@ Public Class MonthDayIndex
         End Set
     End Property
 
-    Private mReportA As Char = Chr(160)
+    Private mReportA As Char = cKeyACTION_PERIOD_SAME
     Friend Property ReportA() As Char
         Get
             Return mReportA
@@ -213,18 +213,18 @@ Public Class MonthDayIndex
 
 
             ' Non-breaking spaces keep the padding from collapsing. For example, day 5 becomes "5"
-            ' plus one Chr(160).
-            iDisplayType = mDayNr.ToString.PadRight(2, Chr(160))
+            ' plus one no-break space.
+            iDisplayType = mDayNr.ToString.PadRight(2, cEspaceInsecable)
 
-            iDisplayType = iDisplayType & Chr(160) & _
-            IIf(mFerie, cAction1Letter(Action.ACTION_FERIE), Chr(160)).ToString & Chr(13) & Chr(10)
+            iDisplayType = iDisplayType & cEspaceInsecable & _
+            IIf(mFerie, cAction1Letter(Action.ACTION_FERIE), cEspaceInsecable).ToString & vbCrLf
 
             ' Item 2 means the same code and no report: the two-letter code. Item 1 means the same
             ' code and the same report: one letter plus the report. Item 0 means anything else:
             ' lowercase morning letter, both reports, then lowercase afternoon letter.
             If mTypeM = mTypeA Then
                 If mReportM = mReportA Then
-                    Item = IIf(mReportM = Chr(160), 2, 1)
+                    Item = IIf(mReportM = cKeyACTION_PERIOD_SAME, 2, 1)
                 Else
                     Item = 0
                 End If
@@ -234,14 +234,14 @@ Public Class MonthDayIndex
 
             Select Case Item
                 Case 2
-                    .Text = iDisplayType & Chr(160) & sAction2Letters(mTypeM)
+                    .Text = iDisplayType & cEspaceInsecable & sAction2Letters(mTypeM)
                 Case 1
-                    .Text = iDisplayType & Chr(160) & cAction1Letter(mTypeM) & mReportM
+                    .Text = iDisplayType & cEspaceInsecable & cAction1Letter(mTypeM) & mReportM
                 Case 0
                     .Text = iDisplayType & cAction1Letter(mTypeM).ToString.ToLower & mReportM & mReportA & cAction1Letter(mTypeA).ToString.ToLower
             End Select
 
-            .Text = .Text.PadRight(8, Chr(160))
+            .Text = .Text.PadRight(8, cEspaceInsecable)
 
             ' Today's label is shrunk and offset by 2 pixels instead of 1, leaving a wider frame
             ' of the panel colour.

@@ -30,7 +30,7 @@ Module Outlook
             End If
             iPopupCount += 1
             With frmPopup
-                .lblMessage.Text = "Accès au calendrier Outlook..." & vbCrLf & sText
+                .lblMessage.Text = sWaitOutlook & vbCrLf & sText
                 ' This repaints the message now, before the Outlook work that follows.
                 .Refresh()
             End With
@@ -85,7 +85,7 @@ Module Outlook
                 With oDayIndex
 
                     ' Only the first 28 letters are searched.
-                    eTypeAction = Array.IndexOf(cKeyAction1Letter, cols(1), 0, 28)
+                    eTypeAction = Array.IndexOf(cKeyAction1Letter, cols(1), 0, COUNT_ACTION)
 
                     If eTypeAction = Action.ACTION_VACANCE Then
                         .Vacance = True
@@ -107,7 +107,7 @@ Module Outlook
                         ' or "-" is then the report for both halves. Any other character leaves
                         ' the day unchanged.
                         Select Case cCol2
-                            Case "}", "+", "-"
+                            Case "}", cKeyACTION_PERIOD_NEXT, cKeyACTION_PERIOD_PREV
                                 .TypeM = eTypeAction
                                 .TypeA = eTypeAction
                                 If cCol2 = "}" Then
@@ -116,14 +116,14 @@ Module Outlook
                                     .ReportA = cCol2
                                 End If
 
-                            Case "M"
+                            Case cKeyACTION_MATIN
                                 .TypeM = eTypeAction
                                 If cCol3 = "}" Then
                                 Else
                                     .ReportM = cCol3
                                 End If
 
-                            Case "A"
+                            Case cKeyACTION_APRES_MIDI
                                 .TypeA = eTypeAction
                                 If cCol3 = "}" Then
                                 Else
@@ -187,8 +187,8 @@ Module Outlook
             .TypeA = Action.ACTION_NO_ACTION
             ' A non-breaking space marks "no report" and is the same marker that Create1Appt
             ' leaves out of the body.
-            .ReportM = ChrW(&HA0)
-            .ReportA = ChrW(&HA0)
+            .ReportM = cKeyACTION_PERIOD_SAME
+            .ReportA = cKeyACTION_PERIOD_SAME
             .Ferie = False
             .Vacance = False
             .Vacance2 = False
@@ -205,7 +205,7 @@ Module Outlook
         With oAppt
             ' Non-breaking-space arguments are omitted, so a whole day without a report gets the
             ' body "{x}", where x is the action letter.
-            .Body = "{" & cKeyAction1Letter(eTypeAction) & IIf(cTypeMA = ChrW(160), "", cTypeMA) & IIf(cReportMA = ChrW(160), "", cReportMA) & "}"
+            .Body = "{" & cKeyAction1Letter(eTypeAction) & IIf(cTypeMA = cKeyACTION_JOUR_ENTIER, "", cTypeMA) & IIf(cReportMA = cKeyACTION_PERIOD_SAME, "", cReportMA) & "}"
             sSubject = IIf(bActionGetActionLabel(eTypeAction), sApptLabel(eTypeAction), sActionLabel(eTypeAction))
             ' "%" is replaced by sPrecision1 and "#" by sPrecision2. An empty precision leaves its
             ' placeholder in the subject.
@@ -215,7 +215,7 @@ Module Outlook
             .Sensitivity = iActionSensitivity(eTypeAction)
             .BusyStatus = iActionBusyStatus(eTypeAction)
             Select Case cTypeMA
-                Case "M"
+                Case cKeyACTION_MATIN
                     ' A morning runs from midnight to sAfterNoon, and an afternoon runs from
                     ' sAfterNoon to 23:59. The date string plus the time is converted back using
                     ' the current culture.
@@ -224,7 +224,7 @@ Module Outlook
                     .AllDayEvent = False
 
 
-                Case "A"
+                Case cKeyACTION_APRES_MIDI
                     .Start = sDate & " " & sAfterNoon
                     .End = sDate & " 23:59"
                     .AllDayEvent = False

@@ -14,8 +14,8 @@ Public Class frmEnvironment
             "Répertoire d'installation" & vbCrLf & "=" & sAppPath, vbCrLf, _
             "Répertoire ""Mes Documents""" & vbCrLf & "=" & sMyDocsPath, vbCrLf, _
             "Fichier Paramètres" & vbCrLf & "=" & sConfigIniFile, vbCrLf, _
-            "Format paramètres=9", vbCrLf, _
-            "Fichier journal" & vbCrLf & "=" & sMyDocsPath, "GarroNo.log", vbCrLf, _
+            "Format paramètres=" & EXPECTED_INI_FILE_FORMAT, vbCrLf, _
+            "Fichier journal" & vbCrLf & "=" & sMyDocsPath, sLogFileName, vbCrLf, _
             "Windows" & vbCrLf & "=" & Environment.OSVersion.ToString & " (" & GetOSVersionText() & ")", vbCrLf, _
             "Compact Framework" & vbCrLf & "=" & Environment.Version.ToString & " (" & GetCFVersionText() & ")", vbCrLf, _
             "Pocket Outlook=" & Outlook.poSession.Version.ToString, vbCrLf, _
@@ -77,10 +77,10 @@ Public Class frmEnvironment
     Private Sub miSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miSend.Click
         ' The log is rewritten first so the file the user is told to attach is current.
         WriteEnvironment()
-        MsgBox("Joignez également le fichier" & vbCrLf & sMyDocsPath & "GarroNo.log" & vbCrLf & vbCrLf & "Puis envoyez le message à partir de votre boîte d'envoi", , "Email")
+        MsgBox("Joignez également le fichier" & vbCrLf & sMyDocsPath & sLogFileName & vbCrLf & vbCrLf & "Puis envoyez le message à partir de votre boîte d'envoi", , "Email")
         ' Any failure launching the mail client ends in a message box instead of an exception.
         Try
-            With Diagnostic.Process.LaunchAppli("tmail.exe", "mailto:contact@support.example?subject=Environnement&body=Joignez également le fichier " & sMyDocsPath & "GarroNo.log" & vbCrLf & vbCrLf & txtEnvironment.Text)
+            With Diagnostic.Process.LaunchAppli("tmail.exe", "mailto:contact@support.example?subject=Environnement&body=Joignez également le fichier " & sMyDocsPath & sLogFileName & vbCrLf & vbCrLf & txtEnvironment.Text)
                 MsgBox("Email prêt dans votre boîte d'envoi.", , "Email")
             End With
         Catch ex As Exception

@@ -92,7 +92,7 @@ Public Class frmFerie
             .Add(sdApptDate.ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Pâques")
             .Add(sdApptDate.AddDays(1).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Lundi de Pâques")
             Select Case sOffCountry
-                Case "France", "Belgique", "Suisse", "Luxembourg"
+                Case sFRANCE, sBELGIQUE, sSUISSE, sLUXEMBOURG
                     .Add(sApptDate & "0101" & Chr(13) & "1" & Chr(13) & "Jour de l'An")
                     .Add(sApptDate & "0501" & Chr(13) & "1" & Chr(13) & "Fête du travail")
                     .Add(sdApptDate.AddDays(39).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Ascension")
@@ -100,7 +100,7 @@ Public Class frmFerie
                     .Add(sdApptDate.AddDays(50).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Lundi Pentecôte")
                     .Add(sApptDate & "1225" & Chr(13) & "1" & Chr(13) & "Noël")
                     Select Case sOffCountry
-                        Case "France"
+                        Case sFRANCE
                             .Add(sApptDate & "0508" & Chr(13) & "1" & Chr(13) & "Victoire 1945")
                             .Add(sApptDate & "0714" & Chr(13) & "1" & Chr(13) & "Fête Nationale")
                             .Add(sApptDate & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
@@ -113,7 +113,7 @@ Public Class frmFerie
                                 .Add(sApptDate & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
                                 .Add(sdApptDate.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Vendredi Saint")
                             End If
-                        Case "Belgique"
+                        Case sBELGIQUE
                             .Add(sApptDate & "1102" & Chr(13) & "0" & Chr(13) & "Fête des Morts")
                             gh = cboSousPays.SelectedIndex
                             ' Index 0 ("<Toutes>") adds the holidays of all three communities.
@@ -124,14 +124,14 @@ Public Class frmFerie
                             .Add(sApptDate & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
                             .Add(sApptDate & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
                             .Add(sApptDate & "1111" & Chr(13) & "1" & Chr(13) & "Armistice 1918")
-                        Case "Luxembourg"
+                        Case sLUXEMBOURG
                             .Add(sdApptDate.AddDays(-48).ToString("yyyyMMdd") & Chr(13) & "0" & Chr(13) & "Carnaval")
                             .Add(sApptDate & "0623" & Chr(13) & "1" & Chr(13) & "Anniv. Indépend.")
                             .Add(sApptDate & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
                             .Add(sApptDate & "0901" & Chr(13) & "1" & Chr(13) & "Kermesse Lux.")
                             .Add(sApptDate & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
                             .Add(sApptDate & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
-                        Case "Suisse"
+                        Case sSUISSE
                             .Add(sApptDate & "0102" & Chr(13) & "1" & Chr(13) & "Berchtoldstag")
                             .Add(sApptDate & "0106" & Chr(13) & "1" & Chr(13) & "Épiphanie")
                             .Add(sdApptDate.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Vendredi Saint")
@@ -139,7 +139,7 @@ Public Class frmFerie
                             .Add(sApptDate & "0801" & Chr(13) & "1" & Chr(13) & "Fête de la Confédér.")
                             .Add(sApptDate & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
                     End Select
-                Case "Québec"
+                Case sQUEBEC
                     Dim dh As Date
                     Dim sDate, sLabel2 As String
                     ' The dates are written day first and read as French dates, whatever the
@@ -294,17 +294,17 @@ Public Class frmFerie
                 If bFerie Then
                     ' Existing appointments on that date are removed before the new one is added,
                     ' so regenerating the same year does not duplicate it.
-                    DeleteAppointments(dApptDate, "="c, dApptDate, "CREPMAXQIDUNGKF")
+                    DeleteAppointments(dApptDate, "="c, dApptDate, sKeySUPPRESS_ON_ADD_FERIE)
                     poAppointment = poSession.Appointments.Items.AddNew
                     With poAppointment
                         .Body = "{F}"
-                        Dim sTemp As String = CStr(IIf(bActionGetActionLabel(16), sActionLabel(16), sApptLabel(16)))
+                        Dim sTemp As String = CStr(IIf(bActionGetActionLabel(Action.ACTION_FERIE), sActionLabel(Action.ACTION_FERIE), sApptLabel(Action.ACTION_FERIE)))
                         ' A "%" in the template is replaced by the holiday label. A template
                         ' without "%" is used unchanged for every day.
                         .Subject = CStr(IIf(sTemp.IndexOf("%"c) < 0, sTemp, sTemp.Replace("%", sLabel)))
-                        .Categories = sActionCat(16)
-                        .Sensitivity = CType(iActionSensitivity(16), Sensitivity)
-                        .BusyStatus = CType(iActionBusyStatus(16), BusyStatus)
+                        .Categories = sActionCat(Action.ACTION_FERIE)
+                        .Sensitivity = CType(iActionSensitivity(Action.ACTION_FERIE), Sensitivity)
+                        .BusyStatus = CType(iActionBusyStatus(Action.ACTION_FERIE), BusyStatus)
                         .AllDayEvent = True
                         .Start = dApptDate
                         .End = dApptDate
@@ -314,7 +314,7 @@ Public Class frmFerie
                     End With
                 Else
                     ' An unticked day only has its entries deleted; nothing is created.
-                    DeleteAppointments(dApptDate, "="c, dApptDate, "F")
+                    DeleteAppointments(dApptDate, "="c, dApptDate, cKeyACTION_FERIE)
                 End If
 
                 'Calendar
@@ -346,18 +346,18 @@ Public Class frmFerie
         sOffCountry = cboPays.Text
 
         cboSousPays.Items.Clear()
-        cboSousPays.Items.Add("<Toutes>")
+        cboSousPays.Items.Add(sTOUT_SOUS_PAYS)
         Select Case sOffCountry
-            Case "France"
+            Case sFRANCE
                 cboSousPays.Items.Add("Général")
                 cboSousPays.Items.Add("Alsace Moselle")
-            Case "Belgique"
+            Case sBELGIQUE
                 cboSousPays.Items.Add("Franc.")
                 cboSousPays.Items.Add("Néerl.")
                 cboSousPays.Items.Add("German.")
-            Case "Suisse"
-            Case "Québec"
-            Case "Luxembourg"
+            Case sSUISSE
+            Case sQUEBEC
+            Case sLUXEMBOURG
             Case Else
         End Select
         ' Selecting "<Toutes>" raises the area handler, which recalculates for the new country.

@@ -77,13 +77,13 @@ Partial Public Class frmMain
         ' on close. The school holidays file is not copied: it falls back to the default and is
         ' read in place.
         If Not System.IO.File.Exists(sConfigIniFile) Then
-            System.IO.File.Copy(sAppPath + "GarroNo.Default.ini", sConfigIniFile)
+            System.IO.File.Copy(sAppPath + sConfigDefaultFile, sConfigIniFile)
         End If
 
         sVacancesIniFile = sMyDocsPath + sVacancesIniFile
 
         If Not System.IO.File.Exists(sVacancesIniFile) Then
-            sVacancesIniFile = sAppPath + "Vacances.Default.ini"
+            sVacancesIniFile = sAppPath + sVacancesDefaultFile
         End If
 
         System.Windows.Forms.Cursor.Show()
@@ -105,23 +105,23 @@ Partial Public Class frmMain
 
         ' The error message names the default file when bErrorDefault is set, otherwise the user's
         ' config file.
-        sDef = IIf(bErrorDefault, sAppPath + "GarroNo.Default.ini", sConfigIniFile).ToString
+        sDef = IIf(bErrorDefault, sAppPath + sConfigDefaultFile, sConfigIniFile).ToString
         sExcept = ""
         sErrExcept = ""
         ' Codes not listed here (6, or above 10) leave both texts empty. The message is still
         ' shown with the code and its name.
         Select Case iRet
-            Case 0
-            Case 1
+            Case ErrorCode.ERROR_NONE
+            Case ErrorCode.ERROR_NO_DEFAULT
                 sExcept = "n'existe pas"
                 sErrExcept = "Veuillez réinstaller l'application"
-            Case 2, 3
+            Case ErrorCode.ERROR_BAD_FORMAT1, ErrorCode.ERROR_BAD_FORMAT2
                 sExcept = "est trop ancien"
                 sErrExcept = "Il a été remplacé par les valeurs par défaut"
-            Case 4, 5
+            Case ErrorCode.ERROR_BAD_ACTION, ErrorCode.ERROR_NO_ACTION
                 sExcept = "a été modifié"
                 sErrExcept = "Supprimez-le"
-            Case 7 To 10
+            Case ErrorCode.ERROR_BAD_HEADER_SEQUENCE1 To ErrorCode.ERROR_BAD_HEADER_SEQUENCE4
                 sExcept = "a été modifié"
                 sErrExcept = "Veuillez réinstaller l'application"
         End Select
@@ -424,10 +424,10 @@ Partial Public Class frmMain
             ' a school holiday zone, only its own letter (V, Y or B) is deleted. For any other
             ' action, every leave letter in the set is deleted, whatever type is being added.
             Outlook.DeleteAppointments(dApptDateFrom, "]"c, dApptDateTo, _
-                                    IIf(eCurrentActionMain = Action.ACTION_VACANCE, "V", _
-                                    IIf(eCurrentActionMain = Action.ACTION_VACANCE2, "Y", _
-                                    IIf(eCurrentActionMain = Action.ACTION_VACANCE3, "B", _
-                                    "CREPMAXQIDUNGKZH"))).ToString)
+                                    IIf(eCurrentActionMain = Action.ACTION_VACANCE, cKeyACTION_VACANCE, _
+                                    IIf(eCurrentActionMain = Action.ACTION_VACANCE2, cKeyACTION_VACANCE2, _
+                                    IIf(eCurrentActionMain = Action.ACTION_VACANCE3, cKeyACTION_VACANCE3, _
+                                    sKeyACTION_SELECTABLE))).ToString)
 
             'Create new days type appointment
             Dim iDayIndex As Integer
@@ -441,17 +441,17 @@ Partial Public Class frmMain
                     If eCurrentActionMain = Action.ACTION_VACANCE Then
                         .Vacance = bAddRemove
                         If bAddRemove Then
-                            Create1Appt(dApptDate, Action.ACTION_VACANCE, ChrW(160), ChrW(160), "?", "?")
+                            Create1Appt(dApptDate, Action.ACTION_VACANCE, cKeyACTION_JOUR_ENTIER, cKeyACTION_PERIOD_SAME, "?", "?")
                         End If
                     ElseIf eCurrentActionMain = Action.ACTION_VACANCE2 Then
                         .Vacance2 = bAddRemove
                         If bAddRemove Then
-                            Create1Appt(dApptDate, Action.ACTION_VACANCE2, ChrW(160), ChrW(160), "?", "?")
+                            Create1Appt(dApptDate, Action.ACTION_VACANCE2, cKeyACTION_JOUR_ENTIER, cKeyACTION_PERIOD_SAME, "?", "?")
                         End If
                     ElseIf eCurrentActionMain = Action.ACTION_VACANCE3 Then
                         .Vacance3 = bAddRemove
                         If bAddRemove Then
-                            Create1Appt(dApptDate, Action.ACTION_VACANCE3, ChrW(160), ChrW(160), "?", "?")
+                            Create1Appt(dApptDate, Action.ACTION_VACANCE3, cKeyACTION_JOUR_ENTIER, cKeyACTION_PERIOD_SAME, "?", "?")
                         End If
                     Else
 
@@ -468,9 +468,9 @@ Partial Public Class frmMain
                                 ' The postpone list holds the previous, current and next period
                                 ' year (see ShowPostpone). Choose is 1-based, so index 0, 1 and 2
                                 ' give '-', a non-breaking space and '+'.
-                                cMAE = CChar(Choose(cboPostpone.SelectedIndex + 1, "-"c, ChrW(160), "+"c))
+                                cMAE = CChar(Choose(cboPostpone.SelectedIndex + 1, cKeyACTION_PERIOD_PREV, cKeyACTION_PERIOD_SAME, cKeyACTION_PERIOD_NEXT))
                             Else
-                                cMAE = ChrW(160)
+                                cMAE = cKeyACTION_PERIOD_SAME
                             End If
 
                             ' For a single day, starting in the morning and ending in the
@@ -519,14 +519,14 @@ Partial Public Class frmMain
                             ' Otherwise each non-empty half gets its own 'M' or 'A' appointment.
                             If (.TypeM = .TypeA) And (.ReportM = .ReportA) Then
                                 If .TypeM <> Action.ACTION_NO_ACTION Then
-                                    Create1Appt(dApptDate, .TypeM, ChrW(160), .ReportM, "", "")
+                                    Create1Appt(dApptDate, .TypeM, cKeyACTION_JOUR_ENTIER, .ReportM, "", "")
                                 End If
                             Else
                                 If .TypeM <> Action.ACTION_NO_ACTION Then
-                                    Create1Appt(dApptDate, .TypeM, "M"c, .ReportM, "", "")
+                                    Create1Appt(dApptDate, .TypeM, cKeyACTION_MATIN, .ReportM, "", "")
                                 End If
                                 If .TypeA <> Action.ACTION_NO_ACTION Then
-                                    Create1Appt(dApptDate, .TypeA, "A"c, .ReportA, "", "")
+                                    Create1Appt(dApptDate, .TypeA, cKeyACTION_APRES_MIDI, .ReportA, "", "")
                                 End If
                             End If
                         End If
@@ -568,10 +568,10 @@ Partial Public Class frmMain
                     ' clears both halves, and creates one all-day appointment whose body is {F}.
                     Case MonthDayIndex.eDayType.TYPE_TOP_RIGHT
                         If .Ferie() Then
-                            Outlook.DeleteAppointments(dApptDate, "="c, dApptDate, "F")
+                            Outlook.DeleteAppointments(dApptDate, "="c, dApptDate, cKeyACTION_FERIE)
                             .Ferie = False
                         Else
-                            Outlook.DeleteAppointments(dApptDate, "="c, dApptDate, "CREPMAXQIDUNGKF")
+                            Outlook.DeleteAppointments(dApptDate, "="c, dApptDate, sKeySUPPRESS_ON_ADD_FERIE)
                             .TypeM = Action.ACTION_NO_ACTION
                             .TypeA = Action.ACTION_NO_ACTION
                             .Ferie = True
@@ -594,8 +594,8 @@ Partial Public Class frmMain
                             End With
                             Outlook.PopupPO("")
                         End If
-                        .ReportM = ChrW(160)
-                        .ReportA = ChrW(160)
+                        .ReportM = cKeyACTION_PERIOD_SAME
+                        .ReportA = cKeyACTION_PERIOD_SAME
                         eClickState = State.STATE_SELECT_TO
                         .Refresh()
                         ResetState2From()
@@ -680,7 +680,7 @@ Partial Public Class frmMain
                             SetState2To(eCurrentActionMain, _
                                         bAddRemove, _
                                         (.DayNr).ToString + dCurrent.ToString(" MMMM"), _
-                                        CType(IIf(bDayFromMatin, "M"c, "A"c), Char))
+                                        CType(IIf(bDayFromMatin, cKeyACTION_MATIN, cKeyACTION_APRES_MIDI), Char))
 
                         End If
                 End Select
@@ -751,7 +751,7 @@ Partial Public Class frmMain
     Private Sub StartHolidays(ByVal MonthDay As MonthDayIndex, ByVal eAction As Action)
         eCurrentActionMain = eAction
         eCurrentState = State.STATE_SELECT_TO
-        SetState2To(eCurrentActionMain, bAddRemove, CStr(MonthDay.DayNr) + dCurrent.ToString(" MMMM"), ChrW(160))
+        SetState2To(eCurrentActionMain, bAddRemove, CStr(MonthDay.DayNr) + dCurrent.ToString(" MMMM"), cKeyACTION_JOUR_ENTIER)
     End Sub
 
     Private Sub miHol1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -838,7 +838,7 @@ Partial Public Class frmMain
                 "Suppr " + CStr(IIf(eAction = Action.ACTION_VACANCE, sAction, _
                 IIf(eAction = Action.ACTION_VACANCE2, sAction, _
                 IIf(eAction = Action.ACTION_VACANCE3, sAction, "Congés/Absences")))))) _
-            + " du " + sDateFrom + DayPart2String(cMAE) + " au" + ChrW(160) + "?"
+            + " du " + sDateFrom + DayPart2String(cMAE) + " au" + sEspaceInsecable + "?"
 
     End Sub
 
@@ -934,7 +934,7 @@ Partial Public Class frmMain
             ' indexes differ from action values.
             For Each iAction In iHeader2Action
                 eAction = CType(iAction, Action)
-                If Array.IndexOf(eActionSelectable, eAction, 0, 16) <> -1 Then
+                If Array.IndexOf(eActionSelectable, eAction, 0, COUNT_ACTION_SELECTABLE) <> -1 Then
 
                     .Add(cAction1Letter(eAction) + ": " + sActionLabel(eAction))
                     eCboActionMain(iCboActionMainCount) = eAction

@@ -122,7 +122,7 @@ Public Class frmParams
 
         If Not (iAn >= 0 And iLeft >= 0 And iRight > iLeft And (iAn > iRight Or iAn < iLeft)) Then
             If MsgBox("Format = Texte1%A[TextD] où %A sera remplacé par l'année, et ce qui est entre les [] sera ajouté pour l'exportation des détails" & vbCrLf & vbCrLf & "Remettre la valeur par défaut ?", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
-                txtExportName.Text = "Congés-%A[.Détails]"
+                txtExportName.Text = sDefaultExportFile
             Else
                 txtExportName.Focus()
             End If

@@ -78,21 +78,20 @@ Public Class frmTypes
             modAction.eCurrentActionType = eCboActionType(cboAction.SelectedIndex)
             txtNewLabel.Text = sActionLabel(modAction.eCurrentActionType)
             ' False when the section is not visible.
-            bCatVisible = (Array.IndexOf(eNoCategory, modAction.eCurrentActionType, 0, 7) = -1)    ' Not Category is Period etc... so No Comment.
-            ' Each IndexOf here and on the line above searches only the first N entries of its
-            ' list (7, 7, 1, 8, 16, 15, 19). Entries added to a list beyond its count here are
-            ' ignored.
-            bColorFVisible = (Array.IndexOf(eNoColorF, modAction.eCurrentActionType, 0, 7) = -1)       ' No colors for Period dates etc.
-            bColorBVisible = (Array.IndexOf(eNoColorB, modAction.eCurrentActionType, 0, 1) = -1)       ' No colors for Period dates etc.
-            bHeaderVisible = (Array.IndexOf(eNoHeader, modAction.eCurrentActionType, 0, 8) = -1)
-            bAsWorkedVisible = (Array.IndexOf(eNoAsWorked, modAction.eCurrentActionType, 0, 16) = -1)
-            bDeductionVisible = (Array.IndexOf(eNoDeduction, modAction.eCurrentActionType, 0, 15) = -1)
+            bCatVisible = (Array.IndexOf(eNoCategory, modAction.eCurrentActionType, 0, COUNT_NO_CATEGORY) = -1)    ' Not Category is Period etc... so No Comment.
+            ' Each IndexOf here and on the line above searches only the first COUNT_NO_ entries of
+            ' its list. Entries added to a list beyond its count are ignored.
+            bColorFVisible = (Array.IndexOf(eNoColorF, modAction.eCurrentActionType, 0, COUNT_NO_COLOR_F) = -1)       ' No colors for Period dates etc.
+            bColorBVisible = (Array.IndexOf(eNoColorB, modAction.eCurrentActionType, 0, COUNT_NO_COLOR_B) = -1)       ' No colors for Period dates etc.
+            bHeaderVisible = (Array.IndexOf(eNoHeader, modAction.eCurrentActionType, 0, COUNT_NO_HEADER) = -1)
+            bAsWorkedVisible = (Array.IndexOf(eNoAsWorked, modAction.eCurrentActionType, 0, COUNT_NO_AS_WORKED) = -1)
+            bDeductionVisible = (Array.IndexOf(eNoDeduction, modAction.eCurrentActionType, 0, COUNT_NO_DEDUCTION) = -1)
             ' Sensitivity and busy status follow the category list, and balances follow the period
             ' list.
-            bSensitivityVisible = (Array.IndexOf(eNoCategory, modAction.eCurrentActionType, 0, 7) = -1)
-            bPeriodVisible = (Array.IndexOf(eNoPeriod, modAction.eCurrentActionType, 0, 19) = -1)
-            bBalancesVisible = (Array.IndexOf(eNoPeriod, modAction.eCurrentActionType, 0, 19) = -1)
-            bPostponeVisible = (Array.IndexOf(eNoReport, modAction.eCurrentActionType, 0, 19) = -1)
+            bSensitivityVisible = (Array.IndexOf(eNoCategory, modAction.eCurrentActionType, 0, COUNT_NO_CATEGORY) = -1)
+            bPeriodVisible = (Array.IndexOf(eNoPeriod, modAction.eCurrentActionType, 0, COUNT_NO_PERIOD) = -1)
+            bBalancesVisible = (Array.IndexOf(eNoPeriod, modAction.eCurrentActionType, 0, COUNT_NO_PERIOD) = -1)
+            bPostponeVisible = (Array.IndexOf(eNoReport, modAction.eCurrentActionType, 0, COUNT_NO_REPORT) = -1)
             ' Category = Action group.
             butInitCategory.Visible = bCatVisible
             txtCategory.Visible = bCatVisible

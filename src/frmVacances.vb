@@ -93,7 +93,7 @@ Public Class frmVacances
         ' Zero means the selected zone holds none of the three slots, and the slot index is needed
         ' below.
         If iCurrentHolArea = 0 Then
-            MsgBox("Vous devez d'abord définir" & vbNewLine & "le n° de zone (1, 2, 3)" & vbNewLine & "pour '" & cboZone.Text & "'", 0 + 16, "N° de zone indéfini")
+            MsgBox("Vous devez d'abord définir" & vbNewLine & "le n° de zone (1, 2, 3)" & vbNewLine & "pour '" & cboZone.Text & "'", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "N° de zone indéfini")
             Exit Sub
         End If
 
@@ -111,7 +111,7 @@ Public Class frmVacances
             ' The delete runs for every displayed period; only checked ones are then recreated day
             ' by day. The zone slot, 1 to 3, picks both the code and the action, so slot 2 uses
             ' "Y" and ACTION_VACANCE2.
-            DeleteAppointments(dStartSingle, cRec_Holiday, dEndSingle, {"V", "Y", "B"}(iCurrentHolArea - 1))
+            DeleteAppointments(dStartSingle, cRec_Holiday, dEndSingle, {cKeyACTION_VACANCE, cKeyACTION_VACANCE2, cKeyACTION_VACANCE3}(iCurrentHolArea - 1))
 
             ' Both ends are inclusive: 21 Dec to 6 Jan gives 17 days.
             Do While dStartSingle <= dEndSingle
@@ -295,8 +295,7 @@ Public Class frmVacances
                         Select Case sLine(0).ToUpper
                             Case "Format".ToUpper
                                 ' Any Format other than "1" aborts the whole load.
-                                If sLine(1).Trim = "1" Then
-                                Else
+                                If sLine(1).Trim <> sHolidayFormat Then
                                     sError = "Mauvais format"
                                     e = ErrorCode.ERROR_BAD_FORMATH : MsgBox(sError, MsgBoxStyle.OkOnly, "Vacances scolaires")
                                     Exit For
@@ -377,18 +376,18 @@ Public Class frmVacances
     End Sub
 
     Private Sub miDownload_Click(ByVal sender As Object, ByVal e As EventArgs) Handles miDownload.Click
-        Dim LocalFile As String = sAppPath & "Vacances.Default.ini.New"
-        Dim RemoteFile As String = "http://holidays.example/Download/Vacances.Default.ini"
+        Dim LocalFile As String = sAppPath & sVacancesDefaultFile & ".New"
+        Dim RemoteFile As String = "http://holidays.example/Download/" & sVacancesDefaultFile
         Dim eRtn As ErrorCode = DownloadFile(LocalFile, RemoteFile)
         If eRtn = ErrorCode.ERROR_NONE Then
             Try
                 ' This order keeps one backup: drop the old .bak, copy the current file to it,
                 ' then replace the current file. Any failure here is swallowed and the reload
                 ' still runs.
-                IO.File.Delete(sAppPath & "Vacances.Default.ini.bak")
-                IO.File.Copy(sAppPath & "Vacances.Default.ini", sAppPath & "Vacances.Default.ini.bak")
-                IO.File.Delete(sAppPath & "Vacances.Default.ini")
-                IO.File.Move(LocalFile, sAppPath & "Vacances.Default.ini")
+                IO.File.Delete(sAppPath & sVacancesDefaultFile & ".bak")
+                IO.File.Copy(sAppPath & sVacancesDefaultFile, sAppPath & sVacancesDefaultFile & ".bak")
+                IO.File.Delete(sAppPath & sVacancesDefaultFile)
+                IO.File.Move(LocalFile, sAppPath & sVacancesDefaultFile)
             Catch ex As SystemException
             End Try
             ' Load reads the file again and refills the lists. It clears bInitializing only when

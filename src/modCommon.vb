@@ -155,7 +155,7 @@ Module modCommon
         ' The file is opened in append mode and closed on every call. The file name is
         ' concatenated directly, so sMyDocsPath must end with a backslash. Encoding.Default is the
         ' device's ANSI code page.
-        Dim swLogFileWriter As New StreamWriter(sMyDocsPath & "GarroNo.log", True, Encoding.Default)
+        Dim swLogFileWriter As New StreamWriter(sMyDocsPath & sLogFileName, True, Encoding.Default)
 
         With swLogFileWriter
 

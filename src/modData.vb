@@ -516,7 +516,7 @@ Module modData
                                                         ' indices 0 to 27. Its case only decides whether the
                                                         ' column is shown.
                                                         iAction = Array.IndexOf(cKeyAction1Letter, _
-                                                         Char.ToUpper(sKey), 0, 28)
+                                                         Char.ToUpper(sKey), 0, COUNT_ACTION)
                                                         If iAction < 0 Then
                                                             ' Header errors do not stop the loop. Later lines
                                                             ' are still read, and a later error replaces this
@@ -525,7 +525,7 @@ Module modData
                                                             sInputLineError = "[" & _
                                                              CStr(iLine) & "]=" & sInputLine
                                                         ElseIf Array.IndexOf(eNoHeader, CType(iAction, Action), _
-                                                         0, 8) >= 0 Then
+                                                         0, COUNT_NO_HEADER) >= 0 Then
                                                             iErrorCode = ErrorCode.ERROR_BAD_HEADER_SEQUENCE2
                                                             sInputLineError = "[" & _
                                                              CStr(iLine) & "]=" & sInputLine
@@ -593,13 +593,13 @@ Module modData
                                                     For iDateInc = 0 To sTypesSequence.Length - 1
                                                         sKey = CChar(sTypesSequence(iDateInc))
                                                         iAction = Array.IndexOf(cKeyAction1Letter, _
-                                                         Char.ToUpper(sKey), 0, 28)
+                                                         Char.ToUpper(sKey), 0, COUNT_ACTION)
                                                         If iAction < 0 Then
                                                             iErrorCode = ErrorCode.ERROR_BAD_HEADER_SEQUENCE1
                                                             sInputLineError = "[" & _
                                                              CStr(iLine) & "]=" & sInputLine
                                                         ElseIf Array.IndexOf(eNoHeader, CType(iAction, Action), _
-                                                         0, 8) >= 0 Then
+                                                         0, COUNT_NO_HEADER) >= 0 Then
                                                             iErrorCode = ErrorCode.ERROR_BAD_HEADER_SEQUENCE2
                                                             sInputLineError = "[" & _
                                                              CStr(iLine) & "]=" & sInputLine
@@ -977,7 +977,7 @@ Module modData
                             ' 20 upward, with a hidden header equal to the slot plus 1. For
                             ' example, slot 20 gets -21.
                             For iKey1 = 1 To 27
-                                If Array.IndexOf(eNoHeader, CType(iKey1, Action), 0, 8) <> -1 Then
+                                If Array.IndexOf(eNoHeader, CType(iKey1, Action), 0, COUNT_NO_HEADER) <> -1 Then
                                     iAction2Header(iOffset) = -iOffset - 1
                                     iOffset += 1
                                 End If
@@ -1171,7 +1171,7 @@ Module modData
             ' hidden columns are written in lower case, the form ReadConfigPart parses.
             For Each iAction In iHeader2Action
                 iAbsAction = CType(IIf(iAction < 0, -iAction, iAction), Action)
-                If Array.IndexOf(eNoHeader, iAbsAction, 0, 8) = -1 Then
+                If Array.IndexOf(eNoHeader, iAbsAction, 0, COUNT_NO_HEADER) = -1 Then
                     cKey = cKeyAction1Letter(iAbsAction)
                     If iAction < 0 Then cKey = Char.ToLower(cKey)
                     sMsg &= cKey
@@ -1260,7 +1260,7 @@ Module modData
         Select Case cDayPart
             Case cEspaceInsecable
                 sDayPart = ""
-            Case "M"c
+            Case cKeyACTION_MATIN
                 sDayPart = " (matin)"
             Case Else
                 sDayPart = " (après-midi)"
@@ -1292,7 +1292,7 @@ Module modData
              sConfigDefaultFile, iContent)
         Else
             iRet = ErrorCode.ERROR_NO_DEFAULT
-            sInputLineError = sAppPath & "GarroNo.Default.ini inexistant"
+            sInputLineError = sAppPath & sConfigDefaultFile & " inexistant"
         End If
         Return iRet
     End Function

@@ -101,7 +101,7 @@ Module modFileApp
         Private Function GetReport(ByVal byPeriod As Byte) As Char
             ' Returns "-" when bit 7 is set, "+" when only bit 6 is set, otherwise a non-breaking
             ' space. Bit 7 wins when both are set.
-            Return IIf(byPeriod And kbitMonthValid, "-", IIf(byPeriod And kbitNextPeriod, "+", ChrW(160)))
+            Return IIf(byPeriod And kbitPrevPeriod, cKeyACTION_PERIOD_PREV, IIf(byPeriod And kbitNextPeriod, cKeyACTION_PERIOD_NEXT, cKeyACTION_PERIOD_SAME))
         End Function
 
         Public Function GetReportM() As Char
@@ -116,9 +116,9 @@ Module modFileApp
             ' The report bits are replaced: "-" and "+" set one, any other character leaves none.
             byM = byM And Not (kbitPrevPeriod Or kbitNextPeriod)
             Select Case cPeriod
-                Case "-"c    'report précédent
+                Case cKeyACTION_PERIOD_PREV    'report précédent
                     byM = byM Or kbitPrevPeriod
-                Case "+"c    'report suivant
+                Case cKeyACTION_PERIOD_NEXT    'report suivant
                     byM = byM Or kbitNextPeriod
             End Select
         End Sub
@@ -126,9 +126,9 @@ Module modFileApp
         Public Sub SetReportA(ByVal cPeriod As Char)
             byA = byA And Not (kbitPrevPeriod Or kbitNextPeriod)
             Select Case cPeriod
-                Case "-"c   'report précédent
+                Case cKeyACTION_PERIOD_PREV   'report précédent
                     byA = byA Or kbitPrevPeriod
-                Case "+"c    'report suivant
+                Case cKeyACTION_PERIOD_NEXT    'report suivant
                     byA = byA Or kbitNextPeriod
             End Select
         End Sub
@@ -208,7 +208,7 @@ Module modFileApp
         Dim iDayNr As Integer
         If ReadAppointmentsValues(iYear, iMonth) Then
             ' read the values in array
-            iFileIndex = 3
+            iFileIndex = iStrucDayLength
             ' Day 1 starts at index 3, after slot 0. DayOfWeek counts from Sunday, so it is
             ' remapped to Monday 0 through Sunday 6.
             iWeekDay = CInt(DateSerial(iYear, iMonth, 1).DayOfWeek)
@@ -232,7 +232,7 @@ Module modFileApp
                 End With
 
                 iWeekDay = CInt(IIf(iWeekDay = 6, 0, iWeekDay + 1))
-                iFileIndex += 3
+                iFileIndex += iStrucDayLength
             Next
             Return True
         Else
@@ -307,7 +307,7 @@ Module modFileApp
         CreateAppointmentsFileIfRequired(iYear)
 
         ' update the value for each day changed
-        iFileIndex = 3
+        iFileIndex = iStrucDayLength
         Dim MonthDaysDatStrucValue As New modFileApp.MonthDaysDatStruct
         For iDayNr = 1 To 31
             DayClass = MyMonthDaysArray.DayNr(iDayNr)
@@ -342,10 +342,10 @@ Module modFileApp
             MonthDaysDatStrucValue.InitStrucMonthDaysDat(byAppointmentsValues(iFileIndex), byAppointmentsValues(iFileIndex + 1), byAppointmentsValues(iFileIndex + 2))
             MonthDaysDatStrucValue.SetFerie(bFerie)
             If bFerie Then
-                If InStr("CREPMAXQIDUNGKF", cKeyAction1LetterAll(MonthDaysDatStrucValue.GetTypeM)) > 0 Then MonthDaysDatStrucValue.SetTypeM(Action.ACTION_NO_ACTION)
-                If InStr("CREPMAXQIDUNGKF", cKeyAction1LetterAll(MonthDaysDatStrucValue.GetTypeA)) > 0 Then MonthDaysDatStrucValue.SetTypeA(Action.ACTION_NO_ACTION)
-                MonthDaysDatStrucValue.SetReportM(ChrW(160))  ' nbsp
-                MonthDaysDatStrucValue.SetReportA(ChrW(160))
+                If InStr(sKeySUPPRESS_ON_ADD_FERIE, cKeyAction1LetterAll(MonthDaysDatStrucValue.GetTypeM)) > 0 Then MonthDaysDatStrucValue.SetTypeM(Action.ACTION_NO_ACTION)
+                If InStr(sKeySUPPRESS_ON_ADD_FERIE, cKeyAction1LetterAll(MonthDaysDatStrucValue.GetTypeA)) > 0 Then MonthDaysDatStrucValue.SetTypeA(Action.ACTION_NO_ACTION)
+                MonthDaysDatStrucValue.SetReportM(cKeyACTION_PERIOD_SAME)
+                MonthDaysDatStrucValue.SetReportA(cKeyACTION_PERIOD_SAME)
             End If
             MonthDaysDatStrucValue.GetStruc.CopyTo(byAppointmentsValues, iFileIndex)
             WriteAppointmentsValues(iYear, iMonth)
