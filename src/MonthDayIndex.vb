@@ -1,7 +1,7 @@
 Public Class MonthDayIndex
     Inherits System.Windows.Forms.Panel
 
-    Public Event MonthDayClick(ByVal MonthDay As MonthDayIndex, ByVal t As eDayType)
+    Public Event MonthDayClick(ByVal MonthDay As MonthDayIndex, ByVal eClickType As eDayType)
     Public Event TapAndHold(ByVal MonthDay As MonthDayIndex)
 
     Enum eDayType
@@ -135,10 +135,10 @@ Public Class MonthDayIndex
     ''' reference. It expects Controls(0) to be the day Label.
     ''' </summary>
     Shadows Sub Refresh()
-        Dim LabelDay As Label, bCurrentDay As Boolean = False, Item As Integer
+        Dim LabelDay As Label, bCurrentDay As Boolean = False, iLayout As Integer
         LabelDay = CType(Me.Controls(0), Label)
 
-        Dim iDisplayType As String, iMainType As modAction.Action
+        Dim sTopLine As String, iMainType As modAction.Action
 
         ' A weekly rest in the morning forces the non-working default whatever bWorkingDays says.
         If mTypeM = Action.ACTION_REPOS_HEBDOMADAIRE Then
@@ -214,31 +214,31 @@ Public Class MonthDayIndex
 
             ' Non-breaking spaces keep the padding from collapsing. For example, day 5 becomes "5"
             ' plus one no-break space.
-            iDisplayType = mDayNr.ToString.PadRight(2, cEspaceInsecable)
+            sTopLine = mDayNr.ToString.PadRight(2, cEspaceInsecable)
 
-            iDisplayType = iDisplayType & cEspaceInsecable & _
+            sTopLine = sTopLine & cEspaceInsecable & _
             IIf(mFerie, cAction1Letter(Action.ACTION_FERIE), cEspaceInsecable).ToString & vbCrLf
 
-            ' Item 2 means the same code and no report: the two-letter code. Item 1 means the same
-            ' code and the same report: one letter plus the report. Item 0 means anything else:
-            ' lowercase morning letter, both reports, then lowercase afternoon letter.
+            ' Layout 2 means the same code and no report: the two-letter code. Layout 1 means the
+            ' same code and the same report: one letter plus the report. Layout 0 means anything
+            ' else: lowercase morning letter, both reports, then lowercase afternoon letter.
             If mTypeM = mTypeA Then
                 If mReportM = mReportA Then
-                    Item = IIf(mReportM = cKeyACTION_PERIOD_SAME, 2, 1)
+                    iLayout = IIf(mReportM = cKeyACTION_PERIOD_SAME, 2, 1)
                 Else
-                    Item = 0
+                    iLayout = 0
                 End If
             Else
-                Item = 0
+                iLayout = 0
             End If
 
-            Select Case Item
+            Select Case iLayout
                 Case 2
-                    .Text = iDisplayType & cEspaceInsecable & sAction2Letters(mTypeM)
+                    .Text = sTopLine & cEspaceInsecable & sAction2Letters(mTypeM)
                 Case 1
-                    .Text = iDisplayType & cEspaceInsecable & cAction1Letter(mTypeM) & mReportM
+                    .Text = sTopLine & cEspaceInsecable & cAction1Letter(mTypeM) & mReportM
                 Case 0
-                    .Text = iDisplayType & cAction1Letter(mTypeM).ToString.ToLower & mReportM & mReportA & cAction1Letter(mTypeA).ToString.ToLower
+                    .Text = sTopLine & cAction1Letter(mTypeM).ToString.ToLower & mReportM & mReportA & cAction1Letter(mTypeA).ToString.ToLower
             End Select
 
             .Text = .Text.PadRight(8, cEspaceInsecable)
@@ -282,24 +282,24 @@ Public Class MonthDayIndex
             End If
         End If
 
-        Dim t As Label
-        Dim cTemp1 As Color, cTemp2 As Color
+        Dim LabelDay As Label
+        Dim cSavedBack As Color, cSavedFore As Color
 
-        t = CType(Me.Controls(0), Label)
-        cTemp1 = t.BackColor
-        cTemp2 = t.ForeColor
+        LabelDay = CType(Me.Controls(0), Label)
+        cSavedBack = LabelDay.BackColor
+        cSavedFore = LabelDay.ForeColor
 
         ' XOR with &HFFFFFF inverts the RGB and keeps alpha. The repeated Refresh keeps the
         ' inverted label on screen briefly as tap feedback before the colours are restored.
-        t.BackColor = Color.FromArgb((&HFFFFFF Xor cTemp1.ToArgb))
-        t.ForeColor = Color.FromArgb((&HFFFFFF Xor cTemp2.ToArgb))
+        LabelDay.BackColor = Color.FromArgb((&HFFFFFF Xor cSavedBack.ToArgb))
+        LabelDay.ForeColor = Color.FromArgb((&HFFFFFF Xor cSavedFore.ToArgb))
 
         For iRetry As Integer = 0 To 10
-            t.Refresh()
+            LabelDay.Refresh()
         Next
 
-        t.BackColor = cTemp1
-        t.ForeColor = cTemp2
+        LabelDay.BackColor = cSavedBack
+        LabelDay.ForeColor = cSavedFore
     End Function
 
     Private Sub RaiseMonthDayClick(ByVal sender As Object, ByVal bDoubleClick As Boolean)

@@ -251,8 +251,8 @@ Module Outlook
     ''' </summary>
     Private Function TestAppointmentsToDeleteInSameMonth(ByVal bScanForward As Boolean, ByRef dFrom As Date, ByRef dTo As Date, ByVal sDayTypes As String) As Boolean
         Dim bActionIsFound As Boolean = False
-        Dim cFromDay As Integer = dFrom.Day
-        Dim cToDay As Integer = dTo.Day
+        Dim iFromDay As Integer = dFrom.Day
+        Dim iToDay As Integer = dTo.Day
         Dim bTestFerie = Not InStr(sDayTypes, cKeyAction1Letter(Action.ACTION_FERIE)) = 0
         Dim bTestVac1 = Not InStr(sDayTypes, cKeyAction1Letter(Action.ACTION_VACANCE)) = 0
         Dim bTestVac2 = Not InStr(sDayTypes, cKeyAction1Letter(Action.ACTION_VACANCE2)) = 0
@@ -262,7 +262,7 @@ Module Outlook
         If ReadMonthDaysFromAppointmentsFile(dFrom.Year, dFrom.Month) Then
             If bScanForward Then
                 'Test actions in this month, scan forward
-                For iDayNr As Integer = cFromDay To cToDay
+                For iDayNr As Integer = iFromDay To iToDay
                     oMonthDay = MyMonthDaysArray.DayNr(iDayNr)
                     With oMonthDay
                         ' Half-day types are matched by their letter, and the holiday types
@@ -281,14 +281,14 @@ Module Outlook
                             bActionIsFound = True
                         End If
                         If bActionIsFound Then
-                            cFromDay = iDayNr
-                            dFrom = DateSerial(dFrom.Year, dFrom.Month, cFromDay)
+                            iFromDay = iDayNr
+                            dFrom = DateSerial(dFrom.Year, dFrom.Month, iFromDay)
                             Exit For
                         End If
                     End With
                 Next iDayNr
             Else
-                For iDayNr As Integer = cToDay To cFromDay Step -1
+                For iDayNr As Integer = iToDay To iFromDay Step -1
                     oMonthDay = MyMonthDaysArray.DayNr(iDayNr)
                     With oMonthDay
                         If InStr(sDayTypes, cKeyAction1LetterAll(.TypeM).ToString) Then
@@ -305,8 +305,8 @@ Module Outlook
                             bActionIsFound = True
                         End If
                         If bActionIsFound Then
-                            cToDay = iDayNr
-                            dTo = DateSerial(dTo.Year, dTo.Month, cToDay)
+                            iToDay = iDayNr
+                            dTo = DateSerial(dTo.Year, dTo.Month, iToDay)
                             Exit For
                         End If
                     End With

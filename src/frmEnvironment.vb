@@ -46,7 +46,7 @@ Public Class frmEnvironment
 
     Private Sub WriteEnvironment()
         Dim sFileNameTemp As String = sConfigIniFile & ".tmp"
-        Dim sTest As String
+        Dim sContents As String
 
         ' The log order is: displayed environment, raw settings file, then current settings as
         ' rewritten to a temporary file.
@@ -54,24 +54,24 @@ Public Class frmEnvironment
         ' A read failure is logged as a message line instead of stopping the dump.
         Try
             With New StreamReader(sConfigIniFile, System.Text.Encoding.Default)
-                sTest = .ReadToEnd
+                sContents = .ReadToEnd
                 .Close()
             End With
         Catch ex As Exception
-            sTest = "Erreur de lecture de " & sConfigIniFile
+            sContents = "Erreur de lecture de " & sConfigIniFile
         End Try
-        WriteTrace("=====" & sConfigIniFile & " =====" & vbCrLf & sTest & vbCrLf, False)
+        WriteTrace("=====" & sConfigIniFile & " =====" & vbCrLf & sContents & vbCrLf, False)
         ' Current settings go to the .tmp file so the log shows them alongside the saved file.
         WriteConfigAll(sFileNameTemp)
         Try
             With New StreamReader(sFileNameTemp, System.Text.Encoding.Default)
-                sTest = .ReadToEnd
+                sContents = .ReadToEnd
                 .Close()
             End With
         Catch ex As Exception
-            sTest = "Erreur de lecture de " & sFileNameTemp
+            sContents = "Erreur de lecture de " & sFileNameTemp
         End Try
-        WriteTrace("=====Paramètres actuels=====" & vbCrLf & sTest & vbCrLf, False)
+        WriteTrace("=====Paramètres actuels=====" & vbCrLf & sContents & vbCrLf, False)
         WriteTrace("=====Fin Environnement=====", False)
     End Sub
     Private Sub miSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miSend.Click

@@ -65,15 +65,15 @@ Public Class frmFerie
 
     Private Sub CalcFerie()
 
-        Dim sApptDate As String
-        Dim sdApptDate As Date
-        Dim gh, a, b, c, d, e, m, n As Integer
+        Dim sYear As String
+        Dim dEaster As Date
+        Dim iArea, iDayOfWeek, a, b, c, d, e, m, n As Integer
         Dim sLabel As String
 
         'Pâques
         n = Convert.ToInt32(nudYear.Value)
         ' This is the four-digit year prefix. Fixed-date holidays append "MMdd" to it.
-        sApptDate = n.ToString("0000")
+        sYear = n.ToString("0000")
         ' Easter is computed from the year offset from 1900. For 2024: a=124, d=10, e=3, m=24, and
         ' c=1-(162 Mod 7)=0, so Easter falls on 0+31 = 31 March.
         a = n - 1900
@@ -85,127 +85,127 @@ Public Class frmFerie
         aFerie.Clear()
 
         ' A positive c is a day in April. Zero or a negative c is counted back into March as c+31.
-        sdApptDate = DateSerial(n, CType(IIf(c > 0, 4, 3), Integer), CType(IIf(c > 0, c, c + 31), Integer))
+        dEaster = DateSerial(n, CType(IIf(c > 0, 4, 3), Integer), CType(IIf(c > 0, c, c + 31), Integer))
         With aFerie
             ' Each entry is "yyyyMMdd", CR, a flag, CR, the label. A flag of "1" means the day is
             ' ticked and written. A flag of "0" means it is optional and unticked.
-            .Add(sdApptDate.ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Pâques")
-            .Add(sdApptDate.AddDays(1).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Lundi de Pâques")
+            .Add(dEaster.ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Pâques")
+            .Add(dEaster.AddDays(1).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Lundi de Pâques")
             Select Case sOffCountry
                 Case sFRANCE, sBELGIQUE, sSUISSE, sLUXEMBOURG
-                    .Add(sApptDate & "0101" & Chr(13) & "1" & Chr(13) & "Jour de l'An")
-                    .Add(sApptDate & "0501" & Chr(13) & "1" & Chr(13) & "Fête du travail")
-                    .Add(sdApptDate.AddDays(39).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Ascension")
-                    .Add(sdApptDate.AddDays(49).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Pentecôte")
-                    .Add(sdApptDate.AddDays(50).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Lundi Pentecôte")
-                    .Add(sApptDate & "1225" & Chr(13) & "1" & Chr(13) & "Noël")
+                    .Add(sYear & "0101" & Chr(13) & "1" & Chr(13) & "Jour de l'An")
+                    .Add(sYear & "0501" & Chr(13) & "1" & Chr(13) & "Fête du travail")
+                    .Add(dEaster.AddDays(39).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Ascension")
+                    .Add(dEaster.AddDays(49).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Pentecôte")
+                    .Add(dEaster.AddDays(50).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Lundi Pentecôte")
+                    .Add(sYear & "1225" & Chr(13) & "1" & Chr(13) & "Noël")
                     Select Case sOffCountry
                         Case sFRANCE
-                            .Add(sApptDate & "0508" & Chr(13) & "1" & Chr(13) & "Victoire 1945")
-                            .Add(sApptDate & "0714" & Chr(13) & "1" & Chr(13) & "Fête Nationale")
-                            .Add(sApptDate & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
-                            .Add(sApptDate & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
-                            .Add(sApptDate & "1111" & Chr(13) & "1" & Chr(13) & "Armistice 1918")
+                            .Add(sYear & "0508" & Chr(13) & "1" & Chr(13) & "Victoire 1945")
+                            .Add(sYear & "0714" & Chr(13) & "1" & Chr(13) & "Fête Nationale")
+                            .Add(sYear & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
+                            .Add(sYear & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
+                            .Add(sYear & "1111" & Chr(13) & "1" & Chr(13) & "Armistice 1918")
                             ' Index 0 is "<Toutes>", so areas 0 and 2 both include the Alsace
                             ' Moselle days.
-                            gh = cboSousPays.SelectedIndex
-                            If gh = 0 Or gh = 2 Then
-                                .Add(sApptDate & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
-                                .Add(sdApptDate.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Vendredi Saint")
+                            iArea = cboSousPays.SelectedIndex
+                            If iArea = 0 Or iArea = 2 Then
+                                .Add(sYear & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
+                                .Add(dEaster.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Vendredi Saint")
                             End If
                         Case sBELGIQUE
-                            .Add(sApptDate & "1102" & Chr(13) & "0" & Chr(13) & "Fête des Morts")
-                            gh = cboSousPays.SelectedIndex
+                            .Add(sYear & "1102" & Chr(13) & "0" & Chr(13) & "Fête des Morts")
+                            iArea = cboSousPays.SelectedIndex
                             ' Index 0 ("<Toutes>") adds the holidays of all three communities.
-                            If gh = 0 Or gh = 1 Then .Add(sApptDate & "0927" & Chr(13) & "1" & Chr(13) & "Comm. Francoph.")
-                            If gh = 0 Or gh = 2 Then .Add(sApptDate & "0711" & Chr(13) & "1" & Chr(13) & "Comm. Flamande")
-                            If gh = 0 Or gh = 3 Then .Add(sApptDate & "1115" & Chr(13) & "1" & Chr(13) & "Comm. Germano.")
-                            .Add(sApptDate & "0721" & Chr(13) & "1" & Chr(13) & "Fête Nationale")
-                            .Add(sApptDate & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
-                            .Add(sApptDate & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
-                            .Add(sApptDate & "1111" & Chr(13) & "1" & Chr(13) & "Armistice 1918")
+                            If iArea = 0 Or iArea = 1 Then .Add(sYear & "0927" & Chr(13) & "1" & Chr(13) & "Comm. Francoph.")
+                            If iArea = 0 Or iArea = 2 Then .Add(sYear & "0711" & Chr(13) & "1" & Chr(13) & "Comm. Flamande")
+                            If iArea = 0 Or iArea = 3 Then .Add(sYear & "1115" & Chr(13) & "1" & Chr(13) & "Comm. Germano.")
+                            .Add(sYear & "0721" & Chr(13) & "1" & Chr(13) & "Fête Nationale")
+                            .Add(sYear & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
+                            .Add(sYear & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
+                            .Add(sYear & "1111" & Chr(13) & "1" & Chr(13) & "Armistice 1918")
                         Case sLUXEMBOURG
-                            .Add(sdApptDate.AddDays(-48).ToString("yyyyMMdd") & Chr(13) & "0" & Chr(13) & "Carnaval")
-                            .Add(sApptDate & "0623" & Chr(13) & "1" & Chr(13) & "Anniv. Indépend.")
-                            .Add(sApptDate & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
-                            .Add(sApptDate & "0901" & Chr(13) & "1" & Chr(13) & "Kermesse Lux.")
-                            .Add(sApptDate & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
-                            .Add(sApptDate & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
+                            .Add(dEaster.AddDays(-48).ToString("yyyyMMdd") & Chr(13) & "0" & Chr(13) & "Carnaval")
+                            .Add(sYear & "0623" & Chr(13) & "1" & Chr(13) & "Anniv. Indépend.")
+                            .Add(sYear & "0815" & Chr(13) & "1" & Chr(13) & "Assomption")
+                            .Add(sYear & "0901" & Chr(13) & "1" & Chr(13) & "Kermesse Lux.")
+                            .Add(sYear & "1101" & Chr(13) & "1" & Chr(13) & "Toussaint")
+                            .Add(sYear & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
                         Case sSUISSE
-                            .Add(sApptDate & "0102" & Chr(13) & "1" & Chr(13) & "Berchtoldstag")
-                            .Add(sApptDate & "0106" & Chr(13) & "1" & Chr(13) & "Épiphanie")
-                            .Add(sdApptDate.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Vendredi Saint")
-                            .Add(sApptDate & "0522" & Chr(13) & "1" & Chr(13) & "Journ. du Seigneur")
-                            .Add(sApptDate & "0801" & Chr(13) & "1" & Chr(13) & "Fête de la Confédér.")
-                            .Add(sApptDate & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
+                            .Add(sYear & "0102" & Chr(13) & "1" & Chr(13) & "Berchtoldstag")
+                            .Add(sYear & "0106" & Chr(13) & "1" & Chr(13) & "Épiphanie")
+                            .Add(dEaster.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & "Vendredi Saint")
+                            .Add(sYear & "0522" & Chr(13) & "1" & Chr(13) & "Journ. du Seigneur")
+                            .Add(sYear & "0801" & Chr(13) & "1" & Chr(13) & "Fête de la Confédér.")
+                            .Add(sYear & "1226" & Chr(13) & "1" & Chr(13) & "St Étienne")
                     End Select
                 Case sQUEBEC
-                    Dim dh As Date
+                    Dim dHoliday As Date
                     Dim sDate, sLabel2 As String
                     ' The dates are written day first and read as French dates, whatever the
                     ' device's regional date order.
                     sLabel2 = "Jour de l'An"
                     sDate = CStr("01-01-" & n)
-                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
-                    gh = dh.DayOfWeek
+                    dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
+                    iDayOfWeek = dHoliday.DayOfWeek
                     ' DayOfWeek counts Sunday as 0 and Saturday as 6. A Sunday holiday moves 1 day
                     ' and a Saturday holiday moves 2 days, so both land on Monday.
-                    a = CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))
+                    a = CInt(IIf(iDayOfWeek = 0, 1, IIf(iDayOfWeek = 6, 2, 0)))
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Repos du Nouvel An"
                     sDate = CStr("02-01-" & n)
-                    ' gh is still the weekday of 1 January. If the 1st is Friday or Saturday, the
-                    ' 2nd moves 2 days; if Sunday, it moves 1 day to Tuesday, past the Monday
-                    ' given to the 1st.
-                    a = CInt(IIf(gh = 5, 2, IIf(gh = 6, 2, IIf(gh = 0, 1, 0))))
+                    ' iDayOfWeek is still the weekday of 1 January. If the 1st is Friday or
+                    ' Saturday, the 2nd moves 2 days; if Sunday, it moves 1 day to Tuesday, past
+                    ' the Monday given to the 1st.
+                    a = CInt(IIf(iDayOfWeek = 5, 2, IIf(iDayOfWeek = 6, 2, IIf(iDayOfWeek = 0, 1, 0))))
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Vendredi Saint"
-                    .Add(sdApptDate.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(dEaster.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Jour Nat. des Patriotes"
                     sDate = CStr("25-05-" & n)
-                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
-                    gh = dh.DayOfWeek
+                    dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
+                    iDayOfWeek = dHoliday.DayOfWeek
                     ' This is the Monday strictly before 25 May. For Wednesday (3), 1-3 = -2 gives
                     ' 23 May. For Monday (1), -6-1 = -7 gives 18 May.
-                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh < 2, -6, 1)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek < 2, -6, 1)) - iDayOfWeek).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Fête Nat. du Québec"
                     sDate = CStr("24-06-" & n)
-                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
-                    gh = dh.DayOfWeek
-                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
+                    iDayOfWeek = dHoliday.DayOfWeek
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek = 0, 1, IIf(iDayOfWeek = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Jour du Canada"
                     sDate = CStr("01-07-" & n)
-                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
-                    gh = dh.DayOfWeek
-                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
+                    iDayOfWeek = dHoliday.DayOfWeek
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek = 0, 1, IIf(iDayOfWeek = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Fête du travail"
                     sDate = CStr("01-09-" & n)
-                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
-                    gh = dh.DayOfWeek
+                    dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
+                    iDayOfWeek = dHoliday.DayOfWeek
                     ' This is the first Monday of September. Sunday gives +1, Monday gives 0, and
                     ' Tuesday (2) gives 8-2 = 6, which is the 7th.
-                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh < 2, 1, 8)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek < 2, 1, 8)) - iDayOfWeek).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Action de Grâces"
                     sDate = CStr("01-10-" & n)
-                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
-                    gh = dh.DayOfWeek
+                    dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
+                    iDayOfWeek = dHoliday.DayOfWeek
                     ' This is the second Monday of October. Monday gives +7, which is the 8th.
                     ' Tuesday gives 15-2 = 13, which is the 14th.
-                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh < 2, 8, 15)) - gh).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek < 2, 8, 15)) - iDayOfWeek).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Jour du Souvenir"
                     sDate = CStr("11-11-" & n)
-                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
-                    gh = dh.DayOfWeek
-                    a = CInt(IIf(gh = 6, 2, IIf(gh = 0, 1, 0)))
+                    dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
+                    iDayOfWeek = dHoliday.DayOfWeek
+                    a = CInt(IIf(iDayOfWeek = 6, 2, IIf(iDayOfWeek = 0, 1, 0)))
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Noël"
                     sDate = CStr("25-12-" & n)
-                    dh = Convert.ToDateTime(sDate, FrenchCultureInfo)
-                    gh = dh.DayOfWeek
-                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(gh = 0, 1, IIf(gh = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
+                    dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
+                    iDayOfWeek = dHoliday.DayOfWeek
+                    .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek = 0, 1, IIf(iDayOfWeek = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Lendemain de Noël"
                     sDate = CStr("26-12-" & n)
-                    a = CInt(IIf(gh = 5, 2, IIf(gh = 6, 2, IIf(gh = 0, 1, 0))))
+                    a = CInt(IIf(iDayOfWeek = 5, 2, IIf(iDayOfWeek = 6, 2, IIf(iDayOfWeek = 0, 1, 0))))
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
             End Select
         End With
@@ -224,7 +224,7 @@ Public Class frmFerie
     Private Sub ShowFerie()
 
         Dim s As String
-        Dim gh As Integer
+        Dim iC As Integer
         Dim item As ListViewItem
         Dim sFormatDayNumber As String = "d MMM"
         Dim sFormatDayOfWeek As String = "ddd"
@@ -232,14 +232,14 @@ Public Class frmFerie
 
         lvFerie.Items.Clear()
         lvFerie.BeginUpdate()
-        For gh = 0 To aFerie.Count - 1
-            s = aFerie(gh).ToString
+        For iC = 0 To aFerie.Count - 1
+            s = aFerie(iC).ToString
             Dim sa() As String = s.Split(Chr(13))
 
             ' When bOfficialShowHide is False, only entries flagged "1" are listed. Every entry,
             ' shown or not, records its visibility at the same index.
             If bOfficialShowHide Or sa(1) = "1" Then
-                bDisplayedDay(gh) = True
+                bDisplayedDay(iC) = True
                 item = New ListViewItem
                 With item
                     Dim sDate As String = sa(0)
@@ -251,7 +251,7 @@ Public Class frmFerie
                     lvFerie.Items.Add(item)
                 End With
             Else
-                bDisplayedDay(gh) = False
+                bDisplayedDay(iC) = False
             End If
         Next
 

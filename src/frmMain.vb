@@ -22,14 +22,14 @@ Partial Public Class frmMain
         Application.Run(New frmMain())
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Const nLabelHeight As Integer = 17
 
         Dim iRet As Integer
         Dim iTop, iX, dtop As Integer
         Dim i As Integer
         Dim lbl(6) As Label
-        Dim sMyDocPath As String
+        Dim sLinkFile As String
         Dim sDef As String
         Dim sExcept As String
         Dim sErrExcept As String
@@ -50,9 +50,9 @@ Partial Public Class frmMain
         ' contain a '#', and the text after it must be the target wrapped in one character on each
         ' side (quotes). For example, 23#"\Storage\Congés" gives \Storage\Congés\. Without a '#',
         ' or with a target shorter than two characters, this throws.
-        sMyDocPath = sMyDocsPath + "GarroNo.lnk"
-        If System.IO.File.Exists(sMyDocPath) Then
-            Dim fsMyDocs As System.IO.FileStream = New System.IO.FileStream(sMyDocPath, IO.FileMode.Open, IO.FileAccess.Read)
+        sLinkFile = sMyDocsPath + "GarroNo.lnk"
+        If System.IO.File.Exists(sLinkFile) Then
+            Dim fsMyDocs As System.IO.FileStream = New System.IO.FileStream(sLinkFile, IO.FileMode.Open, IO.FileAccess.Read)
             Dim sr As System.IO.StreamReader = New System.IO.StreamReader(fsMyDocs, System.Text.Encoding.Default)
             Dim sData() As String = Split(sr.ReadLine(), "#")
             Dim sShortcut As String = sData(1).Trim
@@ -399,7 +399,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ChangeDayType()
-        Dim t As Action
+        Dim eNewType As Action
         Dim bAsWorkingDay As Boolean
         Dim bAsWorkedDay As Boolean
         Dim bAsWorked As Boolean
@@ -409,7 +409,7 @@ Partial Public Class frmMain
         Dim monthDayTo As MonthDayIndex
 
         ' When removing, both half-days are written back as ACTION_NO_ACTION, which clears them.
-        t = IIf(bAddRemove, eCurrentActionMain, Action.ACTION_NO_ACTION)
+        eNewType = IIf(bAddRemove, eCurrentActionMain, Action.ACTION_NO_ACTION)
 
         ' A range whose end cell comes before its start cell changes nothing.
         If iDayFrom <= iDayTo Then
@@ -479,14 +479,14 @@ Partial Public Class frmMain
                             ' afternoon only.
                             If iDayFrom = iDayTo Then
                                 If bDayFromMatin Then
-                                    .TypeM = t
+                                    .TypeM = eNewType
                                     .ReportM = cMAE
                                     If Not bDayToMatin Then
-                                        .TypeA = t
+                                        .TypeA = eNewType
                                         .ReportA = cMAE
                                     End If
                                 Else
-                                    .TypeA = t
+                                    .TypeA = eNewType
                                     .ReportA = cMAE
                                 End If
                             Else
@@ -496,21 +496,21 @@ Partial Public Class frmMain
                                 ' ends in the morning. Days in between get both halves.
                                 If iDayIndex = iDayFrom Then
                                     If bDayFromMatin Then
-                                        .TypeM = t
+                                        .TypeM = eNewType
                                         .ReportM = cMAE
                                     End If
-                                    .TypeA = t
+                                    .TypeA = eNewType
                                     .ReportA = cMAE
                                 ElseIf iDayIndex = iDayTo Then
-                                    .TypeM = t
+                                    .TypeM = eNewType
                                     .ReportM = cMAE
                                     If Not bDayToMatin Then
-                                        .TypeA = t
+                                        .TypeA = eNewType
                                         .ReportA = cMAE
                                     End If
                                 Else
-                                    .TypeM = t
-                                    .TypeA = t
+                                    .TypeM = eNewType
+                                    .TypeA = eNewType
                                     .ReportM = cMAE
                                     .ReportA = cMAE
                                 End If
@@ -539,9 +539,9 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub MonthDaysClick(ByVal MonthDay As MonthDayIndex, ByVal t As MonthDayIndex.eDayType)
+    Private Sub MonthDaysClick(ByVal MonthDay As MonthDayIndex, ByVal eClickType As MonthDayIndex.eDayType)
 
-        Dim verb As String
+        Dim sSubject As String
         Dim dApptDate As System.DateTime
         Dim eClickState As State
 
@@ -561,7 +561,7 @@ Partial Public Class frmMain
             With MonthDay
                 dApptDate = Outlook.dmy2Date(.DayNr, dCurrent.Month, dCurrent.Year)
 
-                Select Case t
+                Select Case eClickType
 
                     ' The top-right corner toggles the public holiday mark. Removing it deletes
                     ' only 'F' appointments. Adding it deletes that day's leave appointments,
@@ -578,10 +578,10 @@ Partial Public Class frmMain
                             Outlook.PopupPO("Création")
                             With poSession.Appointments.Items.AddNew
                                 .Body = "{F}"
-                                verb = CType(IIf(bActionGetActionLabel(Action.ACTION_FERIE), sApptLabel(Action.ACTION_FERIE), sActionLabel(Action.ACTION_FERIE)), String)
+                                sSubject = CType(IIf(bActionGetActionLabel(Action.ACTION_FERIE), sApptLabel(Action.ACTION_FERIE), sActionLabel(Action.ACTION_FERIE)), String)
                                 ' Any '%' placeholder in the label is shown as '?' because no
                                 ' count applies to a public holiday.
-                                .Subject = verb.Replace("%", "?")
+                                .Subject = sSubject.Replace("%", "?")
                                 .Categories = sActionCat(Action.ACTION_FERIE)
                                 .Sensitivity = iActionSensitivity(Action.ACTION_FERIE)
                                 .BusyStatus = iActionBusyStatus(Action.ACTION_FERIE)
@@ -664,13 +664,13 @@ Partial Public Class frmMain
                             iDayTo = iDayNr
                             ' The bottom-left corner means the morning and the bottom-right corner
                             ' means the afternoon.
-                            bDayToMatin = t = MonthDayIndex.eDayType.TYPE_BOTTOM_LEFT
+                            bDayToMatin = eClickType = MonthDayIndex.eDayType.TYPE_BOTTOM_LEFT
                             ChangeDayType()
                             ResetState2From()
 
                         Else
                             iDayFrom = iDayNr
-                            bDayFromMatin = t = MonthDayIndex.eDayType.TYPE_BOTTOM_LEFT
+                            bDayFromMatin = eClickType = MonthDayIndex.eDayType.TYPE_BOTTOM_LEFT
 
                             ' Start user choice  
                             eCurrentState = State.STATE_SELECT_TO
@@ -843,7 +843,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub MonthDaysTapAndHold(ByVal MonthDay As MonthDayIndex) Handles MonthDay.TapAndHold
-        Dim sDate1 As String
+        Dim sQuery As String
         Dim dApptDate As System.DateTime
 
         ' A tap-and-hold drops any selection in progress. STATE_NOTHING makes the next click only
@@ -854,12 +854,12 @@ Partial Public Class frmMain
 
         With MonthDay
             dApptDate = Outlook.dmy2Date(.DayNr, dCurrent.Month, dCurrent.Year)
-            sDate1 = Outlook.MakeQuery(dApptDate, "="c, dApptDate, "")
+            sQuery = Outlook.MakeQuery(dApptDate, "="c, dApptDate, "")
         End With
         Outlook.PopupPO("Lecture")
         ' All appointments on that day are fetched and opened one after another in the organizer's
         ' own dialog, then the cell repaints.
-        Outlook.cAppointments = Outlook.poSession.Appointments.Items.Restrict(sDate1)
+        Outlook.cAppointments = Outlook.poSession.Appointments.Items.Restrict(sQuery)
         Outlook.PopupPO("")
         For Each Outlook.poAppointment In Outlook.cAppointments
             Outlook.poAppointment.ShowDialog()
@@ -957,7 +957,7 @@ Partial Public Class frmMain
         Next
     End Sub
 
-    Private Sub miOptionsSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOptions.Click, miOptions1.Click
+    Private Sub miOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOptions.Click, miOptions1.Click
         WriteConfigAll("")
         dudMonth.Focus()
     End Sub
@@ -1049,7 +1049,7 @@ Partial Public Class frmMain
         lblActionRange.Visible = bShow
     End Sub
 
-    Private Sub miOptionsSave_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOptionsSave.Click, miOptionsSave1.Click
+    Private Sub miOptionsSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOptionsSave.Click, miOptionsSave1.Click
 
         WriteConfigAll("")
 

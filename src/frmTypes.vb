@@ -10,7 +10,7 @@ Public Class frmTypes
     ''' This flag makes cboAction_SelectedIndexChanged do nothing while Load builds the list and the
     ''' month items.
     ''' </summary>
-    Dim binitializing As Boolean = True
+    Dim bInitializing As Boolean = True
     Dim bShowTop, bShowBottom As Boolean
     Dim bCatVisible, bColorFVisible, bColorBVisible, bHeaderVisible, bSensitivityVisible, bPeriodVisible As Boolean
     Dim bBalancesVisible, bPostponeVisible, bAsWorkedVisible, bDeductionVisible As Boolean
@@ -41,9 +41,9 @@ Public Class frmTypes
         cboAction.SelectedIndex = Math.Max(0, Array.IndexOf(eCboActionType, modAction.eCurrentActionType, 0, iCboActionTypeCount))
         ' The flag is cleared before the layout call below, because that call fills the fields
         ' through cboAction_SelectedIndexChanged.
-        binitializing = False
+        bInitializing = False
         modCommon.InitContextMenuCCC(Me, InputPanel1)
-        frmMain_Paint(sender, Nothing)
+        frmTypes_Paint(sender, Nothing)
 
         ' Focus on 1st control.
         cboAction.Focus()
@@ -74,7 +74,7 @@ Public Class frmTypes
     Private Sub cboAction_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboAction.SelectedIndexChanged
         ' Initialize fields if they are visible.
         Dim iColor As Integer
-        If Not binitializing Then
+        If Not bInitializing Then
             modAction.eCurrentActionType = eCboActionType(cboAction.SelectedIndex)
             txtNewLabel.Text = sActionLabel(modAction.eCurrentActionType)
             ' False when the section is not visible.
@@ -266,11 +266,11 @@ Public Class frmTypes
     Private Sub cboStartPeriod_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboStartPeriod.SelectedIndexChanged
         ' Index 0 is "(Pas de période)". With no period start, postpone is disabled, unchecked and
         ' stored directly, since a disabled box never gets the LostFocus that stores it.
-        Dim bColor As Boolean = (cboStartPeriod.SelectedIndex <> 0)
+        Dim bHasPeriod As Boolean = (cboStartPeriod.SelectedIndex <> 0)
         ' Disable Postpone if Start Period is disabled.
-        lblPostponeAllowed.Enabled = bColor
-        chkPostponeAllowed.Enabled = bColor
-        If bColor = False Then
+        lblPostponeAllowed.Enabled = bHasPeriod
+        chkPostponeAllowed.Enabled = bHasPeriod
+        If bHasPeriod = False Then
             chkPostponeAllowed.Checked = False
             chkPostponeAllowed_LostFocus(sender, e)
         End If
@@ -329,7 +329,7 @@ Public Class frmTypes
         cboAction.Focus()
     End Sub
     '------------------------------------------------------
-    Private Sub pnlFront_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlFore.Click, lblFore.Click
+    Private Sub pnlFore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlFore.Click, lblFore.Click
         lblDay.ForeColor = SetColor(lblFore)
         cColorF(modAction.eCurrentActionType) = lblFore.BackColor
         cboAction.Focus()
@@ -454,7 +454,7 @@ Public Class frmTypes
         End If
     End Sub
     '-------------------------------------------------------------------------------------------
-    Private Sub frmMain_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub frmTypes_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         ' Layout is redone on every paint, and through AdjustScreenLayout each run also reloads
         ' the fields.
         iScreenWidth = Screen.PrimaryScreen.Bounds.Width

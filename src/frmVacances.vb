@@ -365,12 +365,12 @@ Public Class frmVacances
         ' The school year is named by the year it starts in: with a start month of 9, March 2025
         ' gives 2024. Pressing again while today's school year is shown switches to the one
         ' holding dCurrent.
-        Dim [cdate] As String = Today.AddYears(IIf(Today.Month < iHolStartMonth, -1, 0)).Year.ToString
+        Dim sSchoolYear As String = Today.AddYears(IIf(Today.Month < iHolStartMonth, -1, 0)).Year.ToString
         With cboYear
-            If .Text = [cdate] Then
+            If .Text = sSchoolYear Then
                 .Text = dCurrent.AddYears(IIf(dCurrent.Month < iHolStartMonth, -1, 0)).Year.ToString
             Else
-                .Text = [cdate]
+                .Text = sSchoolYear
             End If
         End With
     End Sub

@@ -369,10 +369,10 @@ Module modData
                                     Next
                                 End If
                             Case Else
-                                Dim sKey As Char    '. Action 1 Character
-                                Dim iDateInc, iShift As Integer
+                                Dim cKey As Char    '. Action 1 Character
+                                Dim iPos, iShift As Integer
                                 Dim sTypesSequence, sHHmm As String
-                                Dim sKeyVals(), sPostpone(), sHolidaysVal() As String
+                                Dim sKeyVals(), sPostpone(), sAccFontVals() As String
 
                                 'Separate key from values
                                 sInputLineParts = (sInputLine & "=").Split("="c)
@@ -499,10 +499,10 @@ Module modData
                                                     sExportFile = sInputLineParts(1).Trim
                                                 Case ("AccFont").ToUpper
                                                     '. Font, size, header
-                                                    sHolidaysVal = sInputLineParts(1).Trim.Split(","c)
-                                                    sAccumulationsFont = sHolidaysVal(0).Trim
-                                                    iAccumulationsFontSize = CInt(sHolidaysVal(1).Trim)
-                                                    iAccumulationsHeader = CInt(sHolidaysVal(2).Trim)
+                                                    sAccFontVals = sInputLineParts(1).Trim.Split(","c)
+                                                    sAccumulationsFont = sAccFontVals(0).Trim
+                                                    iAccumulationsFontSize = CInt(sAccFontVals(1).Trim)
+                                                    iAccumulationsHeader = CInt(sAccFontVals(2).Trim)
                                                 Case ("TypesSequence").ToUpper
                                                     '. Header sequence
                                                     '.. If Ini file has less than 20 columns, we force it to 20.
@@ -510,13 +510,13 @@ Module modData
                                                     sTypesSequence = sInputLineParts(1) & "KGHZUDW"
                                                     sTypesSequence = Left(sTypesSequence, 20)
                                                     iOffset = 0
-                                                    For iDateInc = 0 To sTypesSequence.Length - 1
-                                                        sKey = CChar(sTypesSequence(iDateInc))
+                                                    For iPos = 0 To sTypesSequence.Length - 1
+                                                        cKey = CChar(sTypesSequence(iPos))
                                                         ' The letter is upper-cased for the lookup over
                                                         ' indices 0 to 27. Its case only decides whether the
                                                         ' column is shown.
                                                         iAction = Array.IndexOf(cKeyAction1Letter, _
-                                                         Char.ToUpper(sKey), 0, COUNT_ACTION)
+                                                         Char.ToUpper(cKey), 0, COUNT_ACTION)
                                                         If iAction < 0 Then
                                                             ' Header errors do not stop the loop. Later lines
                                                             ' are still read, and a later error replaces this
@@ -536,8 +536,8 @@ Module modData
                                                             ' keeps 0 free, which MakeHeader2Action treats as
                                                             ' "no header". A letter repeated in the sequence
                                                             ' keeps its last position.
-                                                            iAction2Header(iAction) = CInt(IIf(Char.IsLower(sKey), _
-                                                             -iDateInc - 1, iDateInc + 1))
+                                                            iAction2Header(iAction) = CInt(IIf(Char.IsLower(cKey), _
+                                                             -iPos - 1, iPos + 1))
                                                             iOffset += 1
                                                         End If
                                                     Next
@@ -590,10 +590,10 @@ Module modData
                                                     sTypesSequence = sInputLineParts(1) & "KGHZUDW"
                                                     sTypesSequence = Left(sTypesSequence, 20)
                                                     iOffset = 0
-                                                    For iDateInc = 0 To sTypesSequence.Length - 1
-                                                        sKey = CChar(sTypesSequence(iDateInc))
+                                                    For iPos = 0 To sTypesSequence.Length - 1
+                                                        cKey = CChar(sTypesSequence(iPos))
                                                         iAction = Array.IndexOf(cKeyAction1Letter, _
-                                                         Char.ToUpper(sKey), 0, COUNT_ACTION)
+                                                         Char.ToUpper(cKey), 0, COUNT_ACTION)
                                                         If iAction < 0 Then
                                                             iErrorCode = ErrorCode.ERROR_BAD_HEADER_SEQUENCE1
                                                             sInputLineError = "[" & _
@@ -604,17 +604,17 @@ Module modData
                                                             sInputLineError = "[" & _
                                                              CStr(iLine) & "]=" & sInputLine
                                                         Else
-                                                            iAction2Header(iAction) = CInt(IIf(Char.IsLower(sKey), _
-                                                             -iDateInc - 1, iDateInc + 1))
+                                                            iAction2Header(iAction) = CInt(IIf(Char.IsLower(cKey), _
+                                                             -iPos - 1, iPos + 1))
                                                             iOffset += 1
                                                         End If
                                                     Next
                                                 Case ("AccFont").ToUpper
                                                     '. Font, size, header
-                                                    sHolidaysVal = sInputLineParts(1).Trim.Split(","c)
-                                                    sAccumulationsFont = sHolidaysVal(0).Trim
-                                                    iAccumulationsFontSize = CInt(sHolidaysVal(1).Trim)
-                                                    iAccumulationsHeader = CInt(sHolidaysVal(2).Trim)
+                                                    sAccFontVals = sInputLineParts(1).Trim.Split(","c)
+                                                    sAccumulationsFont = sAccFontVals(0).Trim
+                                                    iAccumulationsFontSize = CInt(sAccFontVals(1).Trim)
+                                                    iAccumulationsHeader = CInt(sAccFontVals(2).Trim)
                                             End Select
                                         End If
                                     Case "O" '. Read Officials
@@ -1035,19 +1035,19 @@ Module modData
         '  "#FFFFFF,#000000,0,""2""" returns 4 elements, and
         '  "#FFFFFF,""My categories, and these are mine"",0,""2""" 
         '  also returns 4 elements.
-        Dim iDateInc As Integer
+        Dim iPos As Integer
         Dim bCopy, bAppend, bStartQuote, bInQuote As Boolean
         Dim [cChar] As Char
         Dim iCount As Integer
         Dim sOutputs() As String
         Dim sOutput As String
-        For iDateInc = 0 To sInput.Length - 1
-            [cChar] = sInput.ToCharArray()(iDateInc)
+        For iPos = 0 To sInput.Length - 1
+            [cChar] = sInput.ToCharArray()(iPos)
             Select Case [cChar]
                 Case """"c
-                    If bStartQuote And Mid(sInput, iDateInc + 2, 1) = """" Then
+                    If bStartQuote And Mid(sInput, iPos + 2, 1) = """" Then
                         '. A doubled quote in a quoted string is one quote
-                        bAppend = True : iDateInc += 1
+                        bAppend = True : iPos += 1
                     ElseIf bStartQuote Then
                         '. We already had one, must be a second
                         bCopy = True : bInQuote = True

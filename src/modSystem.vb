@@ -72,7 +72,7 @@ Module modSystem
     Public Function GetDeviceID() As String
         Dim fLoopComplete As Boolean
 
-        Dim rgParam As Byte() = New Byte(FILE_DEVICE_HAL - 1) {}
+        Dim rgParam As Byte() = New Byte(256) {}
         Dim dwPresetIDOffset As Integer
         Dim dwPresetIDSize As Integer
         Dim dwPlatformIDOffset As Integer
@@ -136,7 +136,7 @@ Module modSystem
     Public Function DownloadFile(ByVal localFile As String, ByVal downloadUrl As String) As ErrorCode
 
         Dim response As Net.HttpWebResponse
-        Dim certStream As IO.Stream
+        Dim responseStream As IO.Stream
         Dim nErrorCode As ErrorCode = ErrorCode.ERROR_NONE
         Cursor.Show()
         Cursor.Current = Cursors.WaitCursor
@@ -150,9 +150,9 @@ Module modSystem
             nErrorCode = ErrorCode.ERROR_GETRESPONSE
             response = request.GetResponse
             nErrorCode = ErrorCode.ERROR_GETRESPONSESTREAM
-            certStream = response.GetResponseStream
+            responseStream = response.GetResponseStream
             nErrorCode = ErrorCode.ERROR_STREAMREADER
-            Dim sr As New IO.StreamReader(certStream, System.Text.Encoding.Default)
+            Dim sr As New IO.StreamReader(responseStream, System.Text.Encoding.Default)
             nErrorCode = ErrorCode.ERROR_READTOEND
             Dim content As String = sr.ReadToEnd
             ' An empty body is an error, and nothing is written.
@@ -173,7 +173,7 @@ Module modSystem
             ' Each close has its own Try because the stream or the response is unassigned when an
             ' earlier step failed.
             Try
-                certStream.Close()
+                responseStream.Close()
             Catch ex As Exception
             End Try
             Try
