@@ -53,7 +53,7 @@ Module Outlook
         Dim sQuery As String
         Dim iNumDays As Integer = DateTime.DaysInMonth(iYear, iMonth)
         Dim cols() As Char
-        Dim oDayIndex As New MonthDayIndex
+        Dim oDayIndex As MonthDayIndex
 
         'Réinitialise les PDC du mois en cours
         PopupPO("Lecture")
@@ -72,8 +72,7 @@ Module Outlook
                 ' optional report character, then "}". Padding with three spaces lets cols(2) and
                 ' cols(3) be read even for the shortest body "{x}", which becomes 6 characters
                 ' long.
-                Dim sTemp As String = .Body.Trim & "   "
-                cols = sTemp.ToCharArray
+                cols = (.Body.Trim & "   ").ToCharArray
                 Dim dStart As Date = .Start
                 Dim dEnd As Date = .End
                 Dim eTypeAction As Action
@@ -157,7 +156,7 @@ Module Outlook
     End Sub
 
     Public Sub LoadAndDisplayMonth(ByVal d As Date, ByVal bForcePORead As Boolean)
-        Dim oDayIndex As New MonthDayIndex
+        Dim oDayIndex As MonthDayIndex
         Dim iNumDays As Integer
 
         iNumDays = DateTime.DaysInMonth(d.Year, d.Month)

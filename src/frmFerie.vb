@@ -67,8 +67,7 @@ Public Class frmFerie
 
         Dim sYear As String
         Dim dEaster As Date
-        Dim iArea, iDayOfWeek, a, b, c, d, e, m, n As Integer
-        Dim sLabel As String
+        Dim iArea, iDayOfWeek, a, c, d, e, m, n As Integer
 
         'Pâques
         n = Convert.ToInt32(nudYear.Value)
@@ -145,7 +144,7 @@ Public Class frmFerie
                     ' The dates are written day first and read as French dates, whatever the
                     ' device's regional date order.
                     sLabel2 = "Jour de l'An"
-                    sDate = CStr("01-01-" & n)
+                    sDate = "01-01-" & n
                     dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     iDayOfWeek = dHoliday.DayOfWeek
                     ' DayOfWeek counts Sunday as 0 and Saturday as 6. A Sunday holiday moves 1 day
@@ -153,7 +152,7 @@ Public Class frmFerie
                     a = CInt(IIf(iDayOfWeek = 0, 1, IIf(iDayOfWeek = 6, 2, 0)))
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Repos du Nouvel An"
-                    sDate = CStr("02-01-" & n)
+                    sDate = "02-01-" & n
                     ' iDayOfWeek is still the weekday of 1 January. If the 1st is Friday or
                     ' Saturday, the 2nd moves 2 days; if Sunday, it moves 1 day to Tuesday, past
                     ' the Monday given to the 1st.
@@ -162,49 +161,49 @@ Public Class frmFerie
                     sLabel2 = "Vendredi Saint"
                     .Add(dEaster.AddDays(-2).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Jour Nat. des Patriotes"
-                    sDate = CStr("25-05-" & n)
+                    sDate = "25-05-" & n
                     dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     iDayOfWeek = dHoliday.DayOfWeek
                     ' This is the Monday strictly before 25 May. For Wednesday (3), 1-3 = -2 gives
                     ' 23 May. For Monday (1), -6-1 = -7 gives 18 May.
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek < 2, -6, 1)) - iDayOfWeek).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Fête Nat. du Québec"
-                    sDate = CStr("24-06-" & n)
+                    sDate = "24-06-" & n
                     dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     iDayOfWeek = dHoliday.DayOfWeek
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek = 0, 1, IIf(iDayOfWeek = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Jour du Canada"
-                    sDate = CStr("01-07-" & n)
+                    sDate = "01-07-" & n
                     dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     iDayOfWeek = dHoliday.DayOfWeek
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek = 0, 1, IIf(iDayOfWeek = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Fête du travail"
-                    sDate = CStr("01-09-" & n)
+                    sDate = "01-09-" & n
                     dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     iDayOfWeek = dHoliday.DayOfWeek
                     ' This is the first Monday of September. Sunday gives +1, Monday gives 0, and
                     ' Tuesday (2) gives 8-2 = 6, which is the 7th.
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek < 2, 1, 8)) - iDayOfWeek).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Action de Grâces"
-                    sDate = CStr("01-10-" & n)
+                    sDate = "01-10-" & n
                     dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     iDayOfWeek = dHoliday.DayOfWeek
                     ' This is the second Monday of October. Monday gives +7, which is the 8th.
                     ' Tuesday gives 15-2 = 13, which is the 14th.
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek < 2, 8, 15)) - iDayOfWeek).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Jour du Souvenir"
-                    sDate = CStr("11-11-" & n)
+                    sDate = "11-11-" & n
                     dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     iDayOfWeek = dHoliday.DayOfWeek
                     a = CInt(IIf(iDayOfWeek = 6, 2, IIf(iDayOfWeek = 0, 1, 0)))
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Noël"
-                    sDate = CStr("25-12-" & n)
+                    sDate = "25-12-" & n
                     dHoliday = Convert.ToDateTime(sDate, FrenchCultureInfo)
                     iDayOfWeek = dHoliday.DayOfWeek
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(CInt(IIf(iDayOfWeek = 0, 1, IIf(iDayOfWeek = 6, 2, 0)))).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
                     sLabel2 = "Lendemain de Noël"
-                    sDate = CStr("26-12-" & n)
+                    sDate = "26-12-" & n
                     a = CInt(IIf(iDayOfWeek = 5, 2, IIf(iDayOfWeek = 6, 2, IIf(iDayOfWeek = 0, 1, 0))))
                     .Add(Convert.ToDateTime(sDate, FrenchCultureInfo).AddDays(a).ToString("yyyyMMdd") & Chr(13) & "1" & Chr(13) & sLabel2)
             End Select
@@ -263,15 +262,12 @@ Public Class frmFerie
     Private Sub GenererFeries()
 
         Dim s() As String
-        Dim d, m As String
         Dim bFerie As Boolean
         Dim iC, iDay, iMonth, iYear As Integer
         Dim sLabel As String
         Dim dApptDate As Date
         Dim dM As MonthDayIndex
 
-        d = dCurrent.ToString("MM")
-        m = dCurrent.ToString("yyyy")
         iC = 0
 
         PopupPO("Jours Fériés")
@@ -322,7 +318,7 @@ Public Class frmFerie
                 ' The in-memory month grid is updated only when the generated year and month match
                 ' dCurrent.
                 If dCurrent.Year = iYear And dCurrent.Month = iMonth Then
-                    dM = CType(MyMonthDaysArray.DayNr(iDay), MonthDayIndex)
+                    dM = MyMonthDaysArray.DayNr(iDay)
                     dM.Ferie = bFerie
                 End If
             End If
@@ -408,10 +404,10 @@ Public Class frmFerie
         With nudYear
             ' The button toggles between today's year and dCurrent's year. If they are equal, it
             ' just reselects the same year.
-            If .Value = CType(Today.Year, Decimal) Then
-                .Value = CType(dCurrent.Year, Decimal)
+            If .Value = Today.Year Then
+                .Value = dCurrent.Year
             Else
-                .Value = CType(Today.Year, Decimal)
+                .Value = Today.Year
             End If
         End With
 

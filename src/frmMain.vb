@@ -3,7 +3,6 @@ Imports InTheHand.WindowsMobile.PocketOutlook
 Partial Public Class frmMain
 
     Private bInitializing As Boolean = True
-    Friend MonthDaysArray As MonthDaysArray
     Private lblWeekNr(6) As Label
 
     Public Sub New()
@@ -270,7 +269,7 @@ Partial Public Class frmMain
         iDayOfWeek = IIf(iDayOfWeek = 0, 7, iDayOfWeek)
         For i = 1 To MyMonthDaysArray.Count
 
-            Dim dayItem As MonthDayIndex = CType(MyMonthDaysArray.Item(i), MonthDayIndex)
+            Dim dayItem As MonthDayIndex = MyMonthDaysArray.Item(i)
 
             With dayItem
                 If i < iDayOfWeek Or i >= iDayOfWeek + nextDaysToAdd Then 'this week begins/finishes with days of previous/next month
@@ -303,7 +302,7 @@ Partial Public Class frmMain
             ' cells per row, so truncation reads cells 7, 12, 18, 24, 30 and 36. A cell with DayNr
             ' 0 is hidden, and its row gets a blank label.
             For i = 0 To 5
-                Dim day As MonthDayIndex = CType(MyMonthDaysArray.Item(Int(fNextDay)), MonthDayIndex)
+                Dim day As MonthDayIndex = MyMonthDaysArray.Item(Int(fNextDay))
 
                 dayNr = day.DayNr
                 If dayNr = 0 Then
@@ -414,8 +413,8 @@ Partial Public Class frmMain
         ' A range whose end cell comes before its start cell changes nothing.
         If iDayFrom <= iDayTo Then
 
-            monthDayFrom = CType(MyMonthDaysArray.Item(iDayFrom), MonthDayIndex)
-            monthDayTo = CType(MyMonthDaysArray.Item(iDayTo), MonthDayIndex)
+            monthDayFrom = MyMonthDaysArray.Item(iDayFrom)
+            monthDayTo = MyMonthDaysArray.Item(iDayTo)
 
             ' Delete all appointment
             dApptDateFrom = Outlook.dmy2Date(monthDayFrom.DayNr, dCurrent.Month, dCurrent.Year)
@@ -435,7 +434,7 @@ Partial Public Class frmMain
 
                 ' and create all holidays appointments
 
-                monthDayFrom = CType(MyMonthDaysArray.Item(iDayIndex), MonthDayIndex)
+                monthDayFrom = MyMonthDaysArray.Item(iDayIndex)
                 With monthDayFrom
                     dApptDate = Outlook.dmy2Date(.DayNr, dCurrent.Month, dCurrent.Year)
                     If eCurrentActionMain = Action.ACTION_VACANCE Then
@@ -757,7 +756,7 @@ Partial Public Class frmMain
     Private Sub miHol1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim MonthDay As MonthDayIndex
 
-        MonthDay = CType(MyMonthDaysArray.Item(iDayFrom), MonthDayIndex)
+        MonthDay = MyMonthDaysArray.Item(iDayFrom)
         bAddRemove = Not MonthDay.Vacance
         StartHolidays(MonthDay, Action.ACTION_VACANCE)
     End Sub
@@ -765,7 +764,7 @@ Partial Public Class frmMain
     Private Sub miHol2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim MonthDay As MonthDayIndex
 
-        MonthDay = CType(MyMonthDaysArray.Item(iDayFrom), MonthDayIndex)
+        MonthDay = MyMonthDaysArray.Item(iDayFrom)
         bAddRemove = Not MonthDay.Vacance2
         StartHolidays(MonthDay, Action.ACTION_VACANCE2)
     End Sub
@@ -773,7 +772,7 @@ Partial Public Class frmMain
     Private Sub miHol3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim MonthDay As MonthDayIndex
 
-        MonthDay = CType(MyMonthDaysArray.Item(iDayFrom), MonthDayIndex)
+        MonthDay = MyMonthDaysArray.Item(iDayFrom)
         bAddRemove = Not MonthDay.Vacance3
         StartHolidays(MonthDay, Action.ACTION_VACANCE3)
     End Sub
@@ -969,8 +968,6 @@ Partial Public Class frmMain
 
     Private Sub frmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
 
-        Dim btnFormBottom As Button
-
         iScreenWidth = Screen.PrimaryScreen.Bounds.Width
         iScreenHeight = Screen.PrimaryScreen.Bounds.Height
 
@@ -986,8 +983,7 @@ Partial Public Class frmMain
         Else
             ' add context menu
 
-            btnFormBottom = btnScroll
-            With btnFormBottom
+            With btnScroll
                 .Visible = True
                 .Top = 0
                 .Height = iScreenHeight - 16

@@ -21,7 +21,7 @@ Public Class frmParams
             If bInitializing = True Then
                 wdi = MyWeekDaysArray.AddNewPanel
             Else
-                wdi = CType(MyWeekDaysArray.Item(i), WeekDayIndex)
+                wdi = MyWeekDaysArray.Item(i)
             End If
 
             With wdi
@@ -49,7 +49,6 @@ Public Class frmParams
         chkQuit.Checked = bQuitWhenMin
         chkDisplayBalances.Checked = bDisplayBalances
 
-        txtApresMidi.MaxLength = 5
         txtApresMidi.Text = sAfterNoon
         txtExportName.Text = sExportFile
         ' The designer limits nudPeriodMin to -12..0 and nudPeriodMax to 0..12, so stored values
@@ -65,7 +64,7 @@ Public Class frmParams
         Dim wdi As WeekDayIndex
 
         For i As Integer = 0 To 6
-            wdi = CType(MyWeekDaysArray.Item(i), WeekDayIndex)
+            wdi = MyWeekDaysArray.Item(i)
             bWorkingDays(i) = wdi.Selected
         Next
 
@@ -89,7 +88,7 @@ Public Class frmParams
     End Sub
 
     Private Sub miDefault_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miDefault.Click
-        Dim iResult As Integer = ResetDefault(iLoadConfig.LOAD_CONFIG_PARAMS)
+        ResetDefault(iLoadConfig.LOAD_CONFIG_PARAMS)
         Me.OnLoad(e)
     End Sub
 

@@ -50,8 +50,7 @@ Public Class frmTypes
     End Sub
     '-------------------------------------------------------------------------------------------
     Private Sub miDefault_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miDefault.Click
-        Dim iResult As Integer
-        iResult = ResetDefault(iLoadConfig.LOAD_CONFIG_TYPES)
+        ResetDefault(iLoadConfig.LOAD_CONFIG_TYPES)
         ' OnLoad runs the Load handler again so the list and fields show the restored values.
         OnLoad(e)
     End Sub
@@ -73,7 +72,6 @@ Public Class frmTypes
     '-------------------------------------------------------------------------------------------
     Private Sub cboAction_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboAction.SelectedIndexChanged
         ' Initialize fields if they are visible.
-        Dim iColor As Integer
         If Not bInitializing Then
             modAction.eCurrentActionType = eCboActionType(cboAction.SelectedIndex)
             txtNewLabel.Text = sActionLabel(modAction.eCurrentActionType)
@@ -116,22 +114,19 @@ Public Class frmTypes
             ' Private/Public/Confidential
             lblSensitivity.Visible = bSensitivityVisible
             cboSensitivity.Visible = bSensitivityVisible
-            iColor = iActionSensitivity(modAction.eCurrentActionType)
             ' The stored value must lie in 0 to 3, one per item. Setting it also raises the
             ' combo's handler, which writes the same value back.
-            cboSensitivity.SelectedIndex = iColor
+            cboSensitivity.SelectedIndex = iActionSensitivity(modAction.eCurrentActionType)
             ' Free/Busy status
             lblBusyStatus.Visible = bSensitivityVisible
             cboBusyStatus.Visible = bSensitivityVisible
-            iColor = iActionBusyStatus(modAction.eCurrentActionType)
-            cboBusyStatus.SelectedIndex = iColor
+            cboBusyStatus.SelectedIndex = iActionBusyStatus(modAction.eCurrentActionType)
             ' Period start month
             lblStartPeriod.Visible = bPeriodVisible
             cboStartPeriod.Visible = bPeriodVisible
-            iColor = iActionPeriodStartMonth(modAction.eCurrentActionType)
             ' The value must lie in 0 to 12. Its handler runs only when the index changes, so it
             ' is called explicitly at the end.
-            cboStartPeriod.SelectedIndex = iColor
+            cboStartPeriod.SelectedIndex = iActionPeriodStartMonth(modAction.eCurrentActionType)
             ' Postpone allowed.
             lblPostponeAllowed.Visible = bPostponeVisible
             chkPostponeAllowed.Visible = bPostponeVisible
@@ -153,7 +148,7 @@ Public Class frmTypes
             lblActionUsed.Visible = bShowBottom
             chkActionUsed.Visible = bShowBottom
             ' Only strictly positive positions show as used.
-            chkActionUsed.Checked = CBool(iAction2Header(modAction.eCurrentActionType) > 0)
+            chkActionUsed.Checked = iAction2Header(modAction.eCurrentActionType) > 0
             ' Back / Fore colors (used in the list).
             pnlBack.Visible = bColorBVisible
             lblBackground.Visible = bColorBVisible

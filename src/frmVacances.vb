@@ -239,7 +239,6 @@ Public Class frmVacances
         Dim e As ErrorCode = ErrorCode.ERROR_NONE
         Dim lines() As String
         Dim sValue As String
-        Dim HolidayElement() As String
         Dim HolidayPtr As aHolidayPtr
         Dim r As New IO.StreamReader(sVacancesIniFile, System.Text.Encoding.Default)
         Dim sContent As String = r.ReadToEnd

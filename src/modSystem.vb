@@ -29,8 +29,7 @@ Module modSystem
     ''' </summary>
     Public Sub CallHelp(ByVal sFileTag As String)
 
-        Dim x As Diagnostic.ProcessInfo
-        x = Diagnostic.Process.LaunchAppli("iexplore.exe", sAppPath & sFileTag)
+        Diagnostic.Process.LaunchAppli("iexplore.exe", sAppPath & sFileTag)
     End Sub
 
     ''' <summary>
