@@ -152,12 +152,10 @@ Public Class MonthDayIndex
         End If
 
         With LabelDay
-            If Not mDayNr = Today.Day Then
-            Else
+            If mDayNr = Today.Day Then
                 ' Month and year are compared as one concatenated string, for example month 3
                 ' gives "3" followed by the year digits.
-                If Not dCurrent.Month & dCurrent.Year = Today.Month & Today.Year Then
-                Else
+                If dCurrent.Month & dCurrent.Year = Today.Month & Today.Year Then
                     bCurrentDay = True
                 End If
             End If

@@ -109,23 +109,20 @@ Module Outlook
                             Case "}", cKeyACTION_PERIOD_NEXT, cKeyACTION_PERIOD_PREV
                                 .TypeM = eTypeAction
                                 .TypeA = eTypeAction
-                                If cCol2 = "}" Then
-                                Else
+                                If cCol2 <> "}" Then
                                     .ReportM = cCol2
                                     .ReportA = cCol2
                                 End If
 
                             Case cKeyACTION_MATIN
                                 .TypeM = eTypeAction
-                                If cCol3 = "}" Then
-                                Else
+                                If cCol3 <> "}" Then
                                     .ReportM = cCol3
                                 End If
 
                             Case cKeyACTION_APRES_MIDI
                                 .TypeA = eTypeAction
-                                If cCol3 = "}" Then
-                                Else
+                                If cCol3 <> "}" Then
                                     .ReportA = cCol3
                                 End If
                         End Select

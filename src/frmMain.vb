@@ -172,7 +172,7 @@ Partial Public Class frmMain
                 .Width = 16
                 .Height = 32
                 .ForeColor = Color.Blue
-                .Font = New System.Drawing.Font("Microsoft Sans Serif", CSng(8), _
+                .Font = New System.Drawing.Font("Microsoft Sans Serif", 8, _
                                 FontStyle.Regular)
                 .TextAlign = System.Drawing.ContentAlignment.TopCenter
                 .SendToBack()
