@@ -266,7 +266,7 @@ Public Class frmFerie
         Dim iC, iDay, iMonth, iYear As Integer
         Dim sLabel As String
         Dim dApptDate As Date
-        Dim dM As MonthDayIndex
+        Dim oMonthDay As MonthDayIndex
 
         iC = 0
 
@@ -318,8 +318,8 @@ Public Class frmFerie
                 ' The in-memory month grid is updated only when the generated year and month match
                 ' dCurrent.
                 If dCurrent.Year = iYear And dCurrent.Month = iMonth Then
-                    dM = MyMonthDaysArray.DayNr(iDay)
-                    dM.Ferie = bFerie
+                    oMonthDay = MyMonthDaysArray.DayNr(iDay)
+                    oMonthDay.Ferie = bFerie
                 End If
             End If
             ' iC must advance for every entry, hidden or not, to stay aligned with bDisplayedDay.
